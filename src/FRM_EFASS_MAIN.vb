@@ -24,7 +24,7 @@ Public Class FRM_EFASS_MAIN
 
     Private Sub MenuItem13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         'Instantiate the new document object.
-        CurrentForm = New VALIDATE
+        CurrentForm = New validation
 
         'Show the new document.
         CurrentForm.Show()
@@ -190,7 +190,7 @@ Public Class FRM_EFASS_MAIN
 
             Case "Generalvalidation"
 
-                CurrentForm = New VALIDATE
+                CurrentForm = New validation
 
                 'Show the new document.
                 CurrentForm.Show()

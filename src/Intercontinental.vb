@@ -646,7 +646,7 @@ Module Intercontinental
                     'the footer folder sits one level above the folder of the executing assembly
                     Dim footer_dir As String
                     footer_dir = Application.StartupPath
-                    footer_dir = footer_dir.Substring(0, footer_dir.LastIndexOf("\"))
+                    footer_dir = footer_dir.Substring(0, footer_dir.LastIndexOf(IO.Path.DirectorySeparatorChar))
                     footer_dir = footer_dir & "\Footer"
                     If File.Exists(footer_dir & "\" & str_rpt_tbl) Then
                         Dim sr As StreamReader = System.IO.File.OpenText(footer_dir & "\" & str_rpt_tbl)
@@ -969,7 +969,7 @@ end_of_report:
                         'the footer folder sits one level above the folder of the executing assembly
                         Dim footer_dir As String
                         footer_dir = Application.StartupPath
-                        footer_dir = footer_dir.Substring(0, footer_dir.LastIndexOf("\"))
+                        footer_dir = footer_dir.Substring(0, footer_dir.LastIndexOf(IO.Path.DirectorySeparatorChar))
                         footer_dir = footer_dir & "\Footer"
                         If File.Exists(footer_dir & "\" & str_rpt_tbl) Then
                             Dim sr As StreamReader = System.IO.File.OpenText(footer_dir & "\" & str_rpt_tbl)
@@ -1315,7 +1315,7 @@ end_of_report2:
                     'the footer folder sits one level above the folder of the executing assembly
                     Dim footer_dir As String
                     footer_dir = Application.StartupPath
-                    footer_dir = footer_dir.Substring(0, footer_dir.LastIndexOf("\"))
+                    footer_dir = footer_dir.Substring(0, footer_dir.LastIndexOf(IO.Path.DirectorySeparatorChar))
                     footer_dir = footer_dir & "\Footer"
                     If File.Exists(footer_dir & "\" & str_rpt_tbl) Then
                         Dim sr As StreamReader = System.IO.File.OpenText(footer_dir & "\" & str_rpt_tbl)
@@ -1609,7 +1609,7 @@ end_of_report3:
                     'the footer folder sits one level above the folder of the executing assembly
                     Dim footer_dir As String
                     footer_dir = Application.StartupPath
-                    footer_dir = footer_dir.Substring(0, footer_dir.LastIndexOf("\"))
+                    footer_dir = footer_dir.Substring(0, footer_dir.LastIndexOf(IO.Path.DirectorySeparatorChar))
                     footer_dir = footer_dir & "\Footer"
                     If File.Exists(footer_dir & "\" & str_rpt_tbl) Then
                         Dim sr As StreamReader = System.IO.File.OpenText(footer_dir & "\" & str_rpt_tbl)

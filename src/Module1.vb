@@ -80,8 +80,16 @@ Module Module1
 
     Public YearBegins As String
 
+    Sub Main()
+        loadinitialsettings()
+        lic_info()
+        Application.Run(New FRM_EFASS_MAIN)
+    End Sub
+
     Sub loadinitialsettings()
         Dim Report_Name As String
+        Dim Key As String
+        Dim Value As String
         i = 1
         j = 1
         k = 1
@@ -89,15 +97,39 @@ Module Module1
         jj = 1
         kk = 1
         ' Uses file number 1, so no other file may be open on that number at this point. Each line
-        ' of the .ini file is one report name.
+        ' of the .ini file is KEY=value, split at the first "=": the settings below, a
+        ' "<return>,<n>" parameter (reports_parm from 1) or a return's description (reports_desc
+        ' from 1). reports(1, i) keeps every line from 1.
         FileOpen(1, DataSubdirectory() & "\" & "E-FASS-Interface" & ".ini", OpenMode.Input)
         Do While Not EOF(1)
             Report_Name = LineInput(1)
             Debug.WriteLine(Report_Name)
             reports(1, i) = Report_Name
             i = i + 1
+            If InStr(Report_Name, "=") > 0 Then
+                Key = Trim(Left(Report_Name, InStr(Report_Name, "=") - 1))
+                Value = Mid(Report_Name, InStr(Report_Name, "=") + 1)
+                Select Case UCase(Key)
+                    Case "INST_CODE" : INST_CODE = Value
+                    Case "INST_NAME" : INST_NAME = Value
+                    Case "AS_AT" : AS_AT = Value
+                    Case "YEARBEGINS" : YearBegins = Value
+                    Case "LINE1" : LINE1 = Value
+                    Case "LINE2" : line2 = Value
+                    Case Else
+                        If InStr(Key, ",") > 0 Then
+                            reports_parm(1, j) = Key
+                            reports_parm(2, j) = Value
+                            j = j + 1
+                        Else
+                            reports_desc(1, k) = Key
+                            reports_desc(2, k) = Value
+                            k = k + 1
+                        End If
+                End Select
+            End If
         Loop
-        ' Ends one past the last name: three lines give names at 1 to 3 and HighReportIndex 4. An
+        ' Ends one past the last line: three lines give lines at 1 to 3 and HighReportIndex 4. An
         ' empty file gives 1. More than 40000 lines throws IndexOutOfRangeException.
         HighReportIndex = i
         FileClose(1)
@@ -110,9 +142,9 @@ Module Module1
         Dim strPath As String = Application.StartupPath
 
         ' make sure path doesn't end with "\"
-        If strPath.EndsWith("\") Then strPath = strPath.Remove(strPath.Length - 1, 1)
+        If strPath.EndsWith(IO.Path.DirectorySeparatorChar) Then strPath = strPath.Remove(strPath.Length - 1, 1)
 
-        Dim idx As Integer = strPath.LastIndexOf("\")
+        Dim idx As Integer = strPath.LastIndexOf(IO.Path.DirectorySeparatorChar)
         If idx = 0 Then
             Return strPath
         Else

@@ -608,4 +608,82 @@ Partial Module utility
 
 
 
+    ''' <summary>
+    ''' True when the efass_rptset row of rpt has an external source (EXTSOURCE "Y"). reporttype
+    ''' then holds its DATASOURCE (for example EXCEL) and data_source its DATABASE (the file).
+    ''' </summary>
+    Public Function GetDataSource(ByVal rpt As String, ByRef reporttype As String, ByRef data_source As String, ByRef library As String, ByRef file As String, ByRef member As String) As Boolean
+        Dim cnn As New OleDb.OleDbConnection(global_cnn_str)
+        Dim dtr As OleDb.OleDbDataReader
+        GetDataSource = False
+        cnn.Open()
+        dtr = execute_reader("select * from efass_rptset where rptcode = '" & Trim(rpt).Replace("'", "''") & "'", cnn)
+        If dtr.Read() Then
+            If Trim(dtr.Item("EXTSOURCE") & "") = "Y" Then
+                reporttype = Trim(dtr.Item("DATASOURCE") & "")
+                data_source = Trim(dtr.Item("DATABASE") & "")
+                GetDataSource = True
+            End If
+        End If
+        dtr.Close()
+        cnn.Close()
+    End Function
+
+    ''' <summary>
+    ''' Fills the table of rpt again from EFASS_CONFIG, as PopulateTable does, once
+    ''' RoundupConfigEntries has rounded the config lines. Every number column of the table is
+    ''' then rounded to digits places.
+    ''' </summary>
+    Public Function PopulateTableRounded(ByVal rpt As String, ByVal digits As Integer)
+        Dim cnn As New OleDb.OleDbConnection(global_cnn_str)
+        Dim dtr As OleDb.OleDbDataReader
+        Dim col As Integer
+        Dim sql_str As String = ""
+        PopulateTable(rpt)
+        cnn.Open()
+        dtr = execute_reader("select * from " & QuoteTableName(rpt), cnn)
+        For col = 0 To dtr.FieldCount - 1
+            If dtr.GetFieldType(col) Is GetType(Double) Or dtr.GetFieldType(col) Is GetType(Decimal) Then
+                sql_str = sql_str & ", [" & dtr.GetName(col) & "] = round([" & dtr.GetName(col) & "], " & digits & ")"
+            End If
+        Next
+        dtr.Close()
+        cnn.Close()
+        If sql_str <> "" Then
+            execute_noaffected("", "update " & QuoteTableName(rpt) & " set " & sql_str.Substring(2))
+        End If
+    End Function
+
+    ''' <summary>
+    ''' Reads the delimited GL-line file, each line "ID" & delimeter & "LINE", and sets LINE on
+    ''' the efass_financials rows of that ID, which the LC lines of PopulateConfigTableGlobus sum.
+    ''' </summary>
+    Public Function MarkRecords(ByVal delimeter As String, ByVal filename As String)
+        Dim oledb_cmd As New OleDb.OleDbCommand
+        Dim items() As String
+        Dim line As String
+        Try
+            oledb_cmd.Connection = New OleDb.OleDbConnection(global_cnn_str)
+            oledb_cmd.Connection.Open()
+            oledb_cmd.CommandText = "update efass_financials set LINE = ? where ID = ?"
+
+            FileOpen(1, filename, OpenMode.Input)
+            Do While Not EOF(1)
+                line = LineInput(1)
+                items = line.Split(delimeter)
+                If items.Length > 1 Then
+                    oledb_cmd.Parameters.Clear()
+                    oledb_cmd.Parameters.Add("@LINE", items(1).Trim)
+                    oledb_cmd.Parameters.Add("@ID", items(0).Trim)
+                    oledb_cmd.ExecuteNonQuery()
+                End If
+            Loop
+            oledb_cmd.Connection.Close()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        Finally
+            FileClose(1)
+        End Try
+    End Function
+
 End Module
