@@ -7,7 +7,7 @@ set -e
 here=$(cd "$(dirname "$0")" && pwd)
 data=/tmp/efass-corebanking
 sock=$data/mysqld.sock
-if [ ! -d "$data/mysql" ]; then
+if [ ! -f "$data/mysql" ]; then
   mkdir -p "$data"
   mariadb-install-db --datadir="$data/db" --user=root --auth-root-authentication-method=normal >/dev/null
   touch "$data/mysql"

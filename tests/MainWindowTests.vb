@@ -1,0 +1,30 @@
+Public Class MainWindowTests
+    Inherits TestData
+
+    <Fact>
+    Public Sub StartShowsMenusToolbarAndSettings()
+        Dim main As FRM_EFASS_MAIN = Nothing
+        Dim menus As New List(Of String)
+        Dim buttons As New List(Of String)
+        Dim labels As String = ""
+        Dim probe As New Timer With {.Interval = 100}
+        AddHandler probe.Tick, Sub()
+                                   If Application.OpenForms.Count = 0 Then Return
+                                   probe.Stop()
+                                   main = CType(Application.OpenForms(0), FRM_EFASS_MAIN)
+                                   For Each item As MenuItem In main.Menu.MenuItems
+                                       If item.Visible Then menus.Add(item.Text)
+                                   Next
+                                   For Each b As ToolBarButton In main.ToolBar1.Buttons
+                                       If b.Visible Then buttons.Add(b.Text)
+                                   Next
+                                   labels = main.lblas_at.Text & "|" & main.lblinstitution.Text
+                                   main.Dispose()
+                               End Sub
+        probe.Start()
+        Module1.Main()
+        Assert.Equal(New String() {"&File", "Data Conversion", "Window", "Help"}, menus.ToArray())
+        Assert.Equal(New String() {"ConvertData", "GenerateXML", "Logoff"}, buttons.ToArray())
+        Assert.Equal("30-11-2026|00999 - SAMPLE BANK PLC", labels)
+    End Sub
+End Class

@@ -1,0 +1,66 @@
+''' <summary>
+''' Lays out the program's data folder for a test: the test runner's exe sits in bin/run, so the
+''' program's DataSubdirectory() is bin/. Each test gets a fresh copy of the built database, the
+''' shipped ini and the shipped schemas, footers, samples and workbooks.
+''' </summary>
+Public Class TestData
+    Public Shared ReadOnly Source As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "src"))
+    Public Shared ReadOnly Folder As String = DataSubdirectory()
+
+    ''' <summary>What each message box said, in order; every box is answered with Answer.</summary>
+    Public Shared Messages As New List(Of String)
+    Public Shared Answer As String = "Yes"
+    Private Shared WithEvents Closer As Timer
+
+    Public Sub New()
+        For Each name As String In New String() {"database", "CSVUpload", "XMLOutput"}
+            If Directory.Exists(Path.Combine(Folder, name)) Then Directory.Delete(Path.Combine(Folder, name), True)
+        Next
+        For Each name As String In New String() {"database", "SCHEMAS", "Footer", "sample", "xls", "inputs"}
+            If Directory.Exists(Path.Combine(Source, name)) Then CopyFolder(Path.Combine(Source, name), Path.Combine(Folder, name))
+        Next
+        File.Copy(Path.Combine(Source, "E-FASS-Interface.ini"), Path.Combine(Folder, "E-FASS-Interface.ini"), True)
+        File.Copy(Path.Combine(Source, "Guidelines.txt"), Path.Combine(Folder, "Guidelines.txt"), True)
+        Environment.SetEnvironmentVariable("ODBCINI", Path.GetFullPath(Path.Combine(Source, "..", "stubs", "odbc.ini")))
+        loadinitialsettings()
+        Messages.Clear()
+        Answer = "Yes"
+        If Closer Is Nothing Then
+            Closer = New Timer With {.Interval = 50}
+            Closer.Start()
+        End If
+    End Sub
+
+    Private Shared Sub CopyFolder(ByVal source As String, ByVal target As String)
+        Directory.CreateDirectory(target)
+        For Each f As String In Directory.GetFiles(source)
+            If Not f.EndsWith("-wal") And Not f.EndsWith("-shm") Then File.Copy(f, Path.Combine(target, Path.GetFileName(f)), True)
+        Next
+    End Sub
+
+    ' A message box runs its own message loop, so this timer ticks while one is open: it notes the
+    ' box's text and presses its Answer button (or its only button).
+    Private Shared Sub Closer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Closer.Tick
+        For Each f As Form In Application.OpenForms
+            If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
+                Dim text As Reflection.FieldInfo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                Messages.Add(If(text Is Nothing, "", CStr(text.GetValue(f))))
+                Dim chosen As Button = Nothing
+                For Each c As Control In f.Controls
+                    If TypeOf c Is Button AndAlso (chosen Is Nothing OrElse c.Text.Replace("&", "") = Answer) Then chosen = CType(c, Button)
+                Next
+                chosen.PerformClick()
+                Exit For
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Runs the window's message loop until done() holds or the time is up.</summary>
+    Public Shared Sub WaitFor(ByVal done As Func(Of Boolean))
+        Dim limit As Date = Now.AddSeconds(20)
+        While Not done() AndAlso Now < limit
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+End Class
