@@ -231,7 +231,7 @@ Module Intercontinental
                     'Attempt to get the secondary report file....
                     If M_RPTSET_SEC_TBL_PARM_PTR <> " " Then
                         For x = 1 To 40000
-                            If Not reports_parm(1, i) = "" Then
+                            If Not reports_parm(1, x) = "" Then
                                 If reports_parm(1, x).Trim = M_RPTSET_SEC_TBL_PARM_PTR Then
                                     M_RPTSET_SEC_TBL_PARM_PTR = reports_parm(2, x).Trim
                                     sw.WriteLine("##" & M_RPTSET_SEC_TBL_PARM_PTR.Trim)
@@ -242,7 +242,7 @@ Module Intercontinental
                     End If
                     If M_RPTSET_TER_TBL_PARM_PTR <> " " Then
                         For x = 1 To 40000
-                            If Not reports_parm(1, i) = "" Then
+                            If Not reports_parm(1, x) = "" Then
                                 If reports_parm(1, x).Trim = M_RPTSET_TER_TBL_PARM_PTR Then
                                     M_RPTSET_TER_TBL_PARM_PTR = reports_parm(2, x).Trim
                                     sw.WriteLine("##" & M_RPTSET_TER_TBL_PARM_PTR.Trim)
@@ -726,11 +726,12 @@ end_of_report:
                     ' Now open the file csvfile and transfer to the xmloutput file
                     Dim strt As String
                     Dim strt2, strt2_tb As String
-                    strt = DataSubdirectory() & "\Xmloutput\" & AS_AT & "\" & Trim(rpt) & ".xml"
+                    strt = DataSubdirectory() & "\XMLOutput\" & AS_AT & "\" & Trim(rpt) & ".xml"
                     strt2_tb = DataSubdirectory() & "\CSVUpload\" & Trim(rpt) & ".CSV" ' the first record is the mandatory header record for this sort of reporting
                     If File.Exists(strt) Then
                         File.Delete(strt)
                     End If
+                    Directory.CreateDirectory(Directory.GetParent(strt).FullName)
                     fsXML = New FileStream(strt, FileMode.CreateNew)
                     Dim XmlWriter As New XmlTextWriter(fsXML, Nothing)
 
@@ -1042,6 +1043,7 @@ end_of_report2:
                         File.Delete(strt)
                     End If
                     Dim LineCounter As Integer
+                    Directory.CreateDirectory(Directory.GetParent(strt).FullName)
                     fsXML = New FileStream(strt.Trim, FileMode.CreateNew)
                     Dim XmlWriter As New XmlTextWriter(fsXML, Nothing)
                     LineCounter = 1
@@ -1383,7 +1385,7 @@ end_of_report3:
                     strtemp1 = proch_half.Substring(0, 1)
                     ' Now open the file csvfile and transfer to the xmloutput file
                     CSVFILE = DataSubdirectory() & "\CSVUpload\" & rpt.Trim & ".csv"
-                    strt = DataSubdirectory() & "\XMLOutput\" & rpt.Trim & ".xml"
+                    strt = DataSubdirectory() & "\XMLOutput\" & AS_AT & "\" & rpt.Trim & ".xml"
 
                     'First process the header area
                     If Not File.Exists(CSVFILE) Then
@@ -1393,6 +1395,7 @@ end_of_report3:
                     If File.Exists(strt) Then
                         File.Delete(strt)
                     End If
+                    Directory.CreateDirectory(Directory.GetParent(strt).FullName)
                     fsXML = New FileStream(strt.Trim, FileMode.CreateNew)
                     Dim XmlWriter As New XmlTextWriter(fsXML, Nothing)
                     LineCounter = 1

@@ -681,7 +681,7 @@ Public Class CONVERTDATA
                     '  find the alternate table and write the out put
                     j = 1
                     Do
-                        If StrComp(reports_parm(1, i), "") <> 0 Then
+                        If StrComp(reports_parm(1, j), "") <> 0 Then
                             If StrComp(reports_parm(1, j).Trim, M_RPTSET_SEC_TBL_PARM_PTR) = 0 Then
                                 M_RPTSET_SEC_TBL_PARM_PTR = reports_parm(2, j).Trim
                                 sW.WriteLine("##" & M_RPTSET_SEC_TBL_PARM_PTR.Trim)
@@ -696,7 +696,7 @@ Public Class CONVERTDATA
                     '  find the alternate table and write the out put
                     j = 1
                     Do
-                        If StrComp(reports_parm(1, i), "") <> 0 Then
+                        If StrComp(reports_parm(1, j), "") <> 0 Then
                             If StrComp(reports_parm(1, j).Trim, M_RPTSET_TER_TBL_PARM_PTR) = 0 Then
                                 M_RPTSET_TER_TBL_PARM_PTR = reports_parm(2, j).Trim
                                 sW.WriteLine("##" & M_RPTSET_TER_TBL_PARM_PTR.Trim)

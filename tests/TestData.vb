@@ -10,12 +10,15 @@ Public Class TestData
     ''' <summary>What each message box said, in order; every box is answered with Answer.</summary>
     Public Shared Messages As New List(Of String)
     Public Shared Answer As String = "Yes"
+    Public Shared Typed As String = ""
     Private Shared WithEvents Closer As Timer
 
     Public Sub New()
         For Each name As String In New String() {"database", "CSVUpload", "XMLOutput"}
             If Directory.Exists(Path.Combine(Folder, name)) Then Directory.Delete(Path.Combine(Folder, name), True)
         Next
+        Directory.CreateDirectory(Path.Combine(Folder, "CSVUpload"))
+        Directory.CreateDirectory(Path.Combine(Folder, "XMLOutput"))
         For Each name As String In New String() {"database", "SCHEMAS", "Footer", "sample", "xls", "inputs"}
             If Directory.Exists(Path.Combine(Source, name)) Then CopyFolder(Path.Combine(Source, name), Path.Combine(Folder, name))
         Next
@@ -38,16 +41,19 @@ Public Class TestData
         Next
     End Sub
 
-    ' A message box runs its own message loop, so this timer ticks while one is open: it notes the
-    ' box's text and presses its Answer button (or its only button).
+    ' A message box or input box runs its own message loop, so this timer ticks while one is
+    ' open: it notes the box's text, types Typed into an input box, and presses its Answer button
+    ' (or OK, or its only button).
     Private Shared Sub Closer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Closer.Tick
         For Each f As Form In Application.OpenForms
-            If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
+            If f.Modal AndAlso f.Visible Then
                 Dim text As Reflection.FieldInfo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-                Messages.Add(If(text Is Nothing, "", CStr(text.GetValue(f))))
                 Dim chosen As Button = Nothing
+                If text IsNot Nothing Then Messages.Add(CStr(text.GetValue(f)))
                 For Each c As Control In f.Controls
-                    If TypeOf c Is Button AndAlso (chosen Is Nothing OrElse c.Text.Replace("&", "") = Answer) Then chosen = CType(c, Button)
+                    If TypeOf c Is Label Then Messages.Add(c.Text)
+                    If TypeOf c Is TextBox Then c.Text = Typed
+                    If TypeOf c Is Button AndAlso (chosen Is Nothing OrElse c.Text.Replace("&", "") = Answer OrElse c.Text = "OK") Then chosen = CType(c, Button)
                 Next
                 chosen.PerformClick()
                 Exit For
