@@ -9,39 +9,89 @@ Public Class ConvertDataTests
     End Function
 
     Private Function XmlOf(ByVal rpt As String) As String
-        Return File.ReadAllText(Path.Combine(Folder, "XMLOutput", AS_AT, rpt & ".xml"))
+        Return File.ReadAllText(Path.Combine(Folder, "XMLOutput", AS_AT, rpt & ".xml")).Replace(vbCr, "")
     End Function
 
     <Fact>
     Public Sub Type1DownloadSaveConvertValidate()
         Dim f As CONVERTDATA = Open("MBR100")
         f.Button7.PerformClick()
+        ' The download binds the whole DataSet; the user opens its table in the grid.
         f.DataGrid1.DataMember = "MBR100"
         f.Button2.PerformClick()
-        File.AppendAllText("/tmp/dbg.txt", vbLf & String.Join(" / ", Messages))
-        File.AppendAllText("/tmp/dbg.txt", vbLf & File.ReadAllText(Path.Combine(Folder, "CSVUpload", "MBR100.csv")))
-        File.AppendAllText("/tmp/dbg.txt", vbLf & XmlOf("MBR100"))
+        Assert.Equal("0001,BRANCH 0001,1765000.00" & vbLf & "0002,BRANCH 0002,-275000.00" & vbLf, File.ReadAllText(Path.Combine(Folder, "CSVUpload", "MBR100.csv")).Replace(vbCr, ""))
+        Assert.Contains("<DETAIL>" & vbLf & "<CODE>0001</CODE>" & vbLf & "<DESCRIPTION>BRANCH 0001</DESCRIPTION>" & vbLf & "<AMOUNT >1765000.00</AMOUNT >" & vbLf & "</DETAIL>", XmlOf("MBR100"))
+        Assert.Contains("<CALLREPORT_DESC>DEPOSITS BY BRANCH</CALLREPORT_DESC>", XmlOf("MBR100"))
         f.Button4.PerformClick()
-        File.AppendAllText("/tmp/dbg.txt", vbLf & String.Join(" / ", Messages))
+        Assert.Equal("XML File Succesfully vaildated......", Messages.Last())
+        File.WriteAllText(Path.Combine(Folder, "XMLOutput", AS_AT, "MBR100.xml"), XmlOf("MBR100").Replace("1765000.00", "many"))
+        f.Button4.PerformClick()
+        Assert.StartsWith("Error during Validation of schema....", Messages.Last())
     End Sub
-End Class
-Public Class ConvertDataTests2
-    Inherits TestData
 
     <Fact>
-    Public Sub Others()
+    Public Sub ButtonsRefuseWithoutAReport()
+        Dim f As New CONVERTDATA
+        f.Show()
+        f.Button2.PerformClick()
+        f.Button4.PerformClick()
+        f.cmdnext.PerformClick()
+        Assert.Equal(New String() {"Pls select a report...", "Pls select a report...", "Pls select a report..."}, Messages.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ConvertWithoutSavedFileAsksForTheSave()
+        Open("MBR100")
+        ResetGlobalVariables("MBR100")
+        ConvertToXML("MBR100")
+        Assert.Equal("Pls save the required file and try again....", Messages.First())
+    End Sub
+
+    <Fact>
+    Public Sub Type2NextWritesEachBreakdown()
+        Dim f As CONVERTDATA = Open("MBR200")
+        Assert.Equal("2", f.txtscreen.Text)
+        f.txtitem1.Text = "0001"
+        f.cmdnext.PerformClick()
+        f.txtitem1.Text = "0002"
+        f.cmdnext.PerformClick()
+        Assert.Equal("Breakdown completed proceed with conversion...", Messages.Last())
+        Assert.Equal("#0001," & vbLf & "CA,1000.00" & vbLf & "SA,500.00" & vbLf & "#0002," & vbLf & "CA,1000.00" & vbLf & "SA,500.00" & vbLf, File.ReadAllText(Path.Combine(Folder, "CSVUpload", "MBR200.csv")).Replace(vbCr, ""))
+        ConvertToXML("MBR200")
+        Assert.Contains("<BRANCH>0002</BRANCH>", XmlOf("MBR200"))
+        f.Button4.PerformClick()
+        Assert.Equal("XML File Succesfully vaildated......", Messages.Last())
+    End Sub
+
+    <Fact>
+    Public Sub Type3ConvertAsksForTheSummaryAndAddsTheFooter()
         Typed = "6500.00"
-        For Each rpt As String In New String() {"MBR310", "MBR410"}
-            Dim f As New CONVERTDATA
-            f.Show()
-            f.cboname.SelectedItem = rpt
-            File.AppendAllText("/tmp/dbg.txt", vbLf & "selected " & rpt)
-            f.Button2.PerformClick()
-            File.AppendAllText("/tmp/dbg.txt", vbLf & rpt & ": " & String.Join(" / ", Messages))
-            File.AppendAllText("/tmp/dbg.txt", vbLf & File.ReadAllText(Path.Combine(Folder, "CSVUpload", rpt & ".csv")))
-            File.AppendAllText("/tmp/dbg.txt", vbLf & File.ReadAllText(Path.Combine(Folder, "XMLOutput", AS_AT, rpt & ".xml")))
-            Messages.Clear()
-            f.Close()
-        Next
+        Dim f As CONVERTDATA = Open("MBR310")
+        f.Button2.PerformClick()
+        Assert.EndsWith("##SUMMARY(TOTAL_AMOUNT,)" & vbLf, File.ReadAllText(Path.Combine(Folder, "CSVUpload", "MBR310.csv")))
+        Assert.Contains("<SUMMARY>" & vbLf & "<TOTAL_AMOUNT>6500.00</TOTAL_AMOUNT>" & vbLf & "</SUMMARY>" & vbLf & "</BODY>" & vbLf & "<FOOTER><PREPARED_BY>", XmlOf("MBR310"))
+        f.Button4.PerformClick()
+        Assert.Equal("XML File Succesfully vaildated......", Messages.Last())
+    End Sub
+
+    <Fact>
+    Public Sub Type4ConvertWritesRowsThatViewXmlShows()
+        Dim f As CONVERTDATA = Open("MBR410")
+        f.Button2.PerformClick()
+        Assert.Contains("<ROWID>20</ROWID>" & vbLf & "<DESCRIPTION>BALANCES WITH BANKS</DESCRIPTION>" & vbLf & "<VALUE >2500</VALUE >", XmlOf("MBR410"))
+        f.Button4.PerformClick()
+        Assert.Equal("XML File Succesfully vaildated......", Messages.Last())
+        f.Button6.PerformClick()
+        Assert.Equal(3, CType(f.DataGrid1.DataSource, DataSet).Tables("ROW").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub ViewSampleShowsTheSampleReturn()
+        Dim f As CONVERTDATA = Open("MBR100")
+        ' View Sample is hidden in the designer; shown, it is clicked as a user would.
+        f.Button8.Visible = True
+        f.Button8.PerformClick()
+        Dim shown As sample = CType(CurrentForm, sample)
+        Assert.Equal(2, CType(shown.DataGrid1.DataSource, DataSet).Tables("DETAIL").Rows.Count)
     End Sub
 End Class

@@ -9,9 +9,9 @@ Public Class MainWindowTests
         Dim labels As String = ""
         Dim probe As New Timer With {.Interval = 100}
         AddHandler probe.Tick, Sub()
-                                   If Application.OpenForms.Count = 0 Then Return
+                                   main = Application.OpenForms.OfType(Of FRM_EFASS_MAIN).FirstOrDefault()
+                                   If main Is Nothing Then Return
                                    probe.Stop()
-                                   main = CType(Application.OpenForms(0), FRM_EFASS_MAIN)
                                    For Each item As MenuItem In main.Menu.MenuItems
                                        If item.Visible Then menus.Add(item.Text)
                                    Next

@@ -4,6 +4,7 @@
 ''' shipped ini and the shipped schemas, footers, samples and workbooks.
 ''' </summary>
 Public Class TestData
+    Implements IDisposable
     Public Shared ReadOnly Source As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "src"))
     Public Shared ReadOnly Folder As String = DataSubdirectory()
 
@@ -34,10 +35,11 @@ Public Class TestData
         End If
     End Sub
 
+    ' The database is copied afresh; the other shipped files are only read, so once is enough.
     Private Shared Sub CopyFolder(ByVal source As String, ByVal target As String)
         Directory.CreateDirectory(target)
         For Each f As String In Directory.GetFiles(source)
-            If Not f.EndsWith("-wal") And Not f.EndsWith("-shm") Then File.Copy(f, Path.Combine(target, Path.GetFileName(f)), True)
+            If f.EndsWith(".mdb") Or Not File.Exists(Path.Combine(target, Path.GetFileName(f))) Then File.Copy(f, Path.Combine(target, Path.GetFileName(f)), True)
         Next
     End Sub
 
@@ -59,6 +61,15 @@ Public Class TestData
                 Exit For
             End If
         Next
+    End Sub
+
+    ' Each test's windows go away with it; disposing raises no Closed event, so the main window's
+    ' End is not reached.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            f.Dispose()
+        Next
+        closefile()
     End Sub
 
     ''' <summary>Runs the window's message loop until done() holds or the time is up.</summary>
