@@ -28,3 +28,23 @@ Public Class MainWindowTests
         Assert.Equal("30-11-2026|00999 - SAMPLE BANK PLC", labels)
     End Sub
 End Class
+
+Public Class ProgramEndTests
+    Inherits TestData
+
+    <Fact>
+    Public Sub ExitEndsTheProgram()
+        Dim shown As Boolean
+        Assert.False(RunProgram(shown, "Return"))
+        Assert.True(RunProgram(shown, "alt+f", "Down", "Return"))
+        Assert.True(shown)
+    End Sub
+
+    <Fact>
+    Public Sub LicenceCheckRefusesAMadeUpKeyBeforeTheWindowOpens()
+        execute_noaffected("", "insert into Efass_control (LICENCEKEY, EXPIRYDT, AS_AT) values ('1234.5678', '31-12-2027', '30-11-2026')")
+        Dim shown As Boolean
+        Assert.True(RunProgram(shown, "Return"))
+        Assert.False(shown)
+    End Sub
+End Class

@@ -72,6 +72,24 @@ Public Class TestData
         closefile()
     End Sub
 
+    ''' <summary>
+    ''' Starts the program in a child process on this data folder, types keys into it (xdotool),
+    ''' and tells whether it ended. windowShown says whether its main window had opened.
+    ''' </summary>
+    Public Shared Function RunProgram(ByRef windowShown As Boolean, ByVal ParamArray keys() As String) As Boolean
+        Dim program As Process = Process.Start(New ProcessStartInfo("mono", "eFASSInterface.exe") With {.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory, .UseShellExecute = False})
+        Threading.Thread.Sleep(8000)
+        Dim search As Process = Process.Start(New ProcessStartInfo("xdotool", "search --name ""e-FASS Interface""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        windowShown = search.StandardOutput.ReadToEnd().Trim() <> ""
+        For Each key As String In keys
+            Process.Start("xdotool", "key " & key).WaitForExit()
+            Threading.Thread.Sleep(500)
+        Next
+        If program.WaitForExit(10000) Then Return True
+        program.Kill()
+        Return False
+    End Function
+
     ''' <summary>Runs the window's message loop until done() holds or the time is up.</summary>
     Public Shared Sub WaitFor(ByVal done As Func(Of Boolean))
         Dim limit As Date = Now.AddSeconds(20)
