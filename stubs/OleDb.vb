@@ -15,6 +15,7 @@ Namespace Global.System.Data.OleDb
         Inherits DbConnection
 
         Private connString As String = ""
+        Private dataFile As String
         Friend Inner As SqliteConnection
 
         Public Sub New()
@@ -31,7 +32,10 @@ Namespace Global.System.Data.OleDb
             Set(ByVal value As String)
                 connString = value
                 Dim source As Match = Regex.Match(value, "Data Source\s*=\s*([^;]*)", RegexOptions.IgnoreCase)
-                Inner = New SqliteConnection("Data Source=" & FindFile(source.Groups(1).Value.Trim()))
+                ' The program reads on one connection while it writes on another, as Jet allows;
+                ' SQLite allows it in write-ahead-log mode.
+                dataFile = FindFile(source.Groups(1).Value.Trim())
+                Inner = New SqliteConnection("Data Source=" & dataFile & ";Journal Mode=Wal")
             End Set
         End Property
 
@@ -78,8 +82,8 @@ Namespace Global.System.Data.OleDb
         End Property
 
         Public Overrides Sub Open()
-            If Not File.Exists(Inner.DataSource) AndAlso Not File.Exists(Regex.Replace(Inner.ConnectionString, "^Data Source=", "")) Then
-                Throw New OleDbException("Could not find file '" & Regex.Replace(Inner.ConnectionString, "^Data Source=", "") & "'.")
+            If Not File.Exists(dataFile) Then
+                Throw New OleDbException("Could not find file '" & dataFile & "'.")
             End If
             Inner.Open()
         End Sub

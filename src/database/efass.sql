@@ -74,7 +74,7 @@ INSERT INTO Efass_rptgroup VALUES ('MONTHLY     ', 'Monthly returns');
 INSERT INTO Efass_rptgroup VALUES ('QUARTERLY   ', 'Quarterly returns');
 
 -- MBR100, Type1: deposits by branch, downloaded from the core-banking system (DSN kaplink)
-INSERT INTO efass_rptset VALUES ('MBR100', 'Deposits by branch', 'MBR100', '', '', 'MONTHLY', 'N', 'kaplink', 'efass', 'efass',
+INSERT INTO efass_rptset VALUES ('MBR100', 'Deposits by branch', 'MBR100', '', '', 'MONTHLY     ', 'N', 'kaplink', 'efass', 'efass',
   'select scab as code, concat(''BRANCH '', scab) as description, sum(scbal + scsuma) / 100 as amount from scpf group by scab order by scab',
   '', 'Type1', 3, 0, '', '', 0, 'MBR100', '', '', '', '', '', '', 0, 'CODE', 0);
 CREATE TABLE MBR100 (CODE TEXT COLLATE NOCASE, DESCRIPTION TEXT COLLATE NOCASE, AMOUNT DOUBLE DEFAULT 0);
@@ -84,7 +84,7 @@ INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR100', 3, 'N', 'Y', 'AMOUNT', 'D', ''
 INSERT INTO EFASS_ROWMAJOR VALUES ('MBR100', '-1', 'All rows', 'N', 0, '+');
 
 -- MBR200, Type2: deposit breakdowns, one per branch (>>Next), entered on screen
-INSERT INTO efass_rptset VALUES ('MBR200', 'Deposit breakdown by branch', 'MBR200', '', '', 'MONTHLY', 'N', '', '', '', '', '',
+INSERT INTO efass_rptset VALUES ('MBR200', 'Deposit breakdown by branch', 'MBR200', '', '', 'MONTHLY     ', 'N', '', '', '', '', '',
   'Type2', 2, 1, '', '', 1, 'MBR200', '', '', '', '', '', '', 0, 'CODE', 0);
 CREATE TABLE MBR200 (CODE TEXT COLLATE NOCASE, AMOUNT DOUBLE DEFAULT 0);
 INSERT INTO MBR200 VALUES ('CA', 1000), ('SA', 500);
@@ -98,7 +98,7 @@ CREATE TABLE EFASS_ACCOUNTTYPES (CODE TEXT COLLATE NOCASE, "DESC" TEXT COLLATE N
 INSERT INTO EFASS_ACCOUNTTYPES VALUES ('CA', 'Current accounts'), ('SA', 'Savings accounts'), ('DA', 'Domiciliary accounts');
 
 -- MBR310, Type3: loans by sector, with a summary asked for on conversion and a footer
-INSERT INTO efass_rptset VALUES ('MBR310', 'Loans by sector', 'MBR310', '', '', 'MONTHLY', 'N', '', '', '', '', '',
+INSERT INTO efass_rptset VALUES ('MBR310', 'Loans by sector', 'MBR310', '', '', 'MONTHLY     ', 'N', '', '', '', '', '',
   'Type3', 2, 0, '', '', 0, 'MBR310', '', '', '', '', 'MBR310,4', '', 0, 'CODE', 0);
 CREATE TABLE MBR310 (CODE TEXT COLLATE NOCASE, AMOUNT DOUBLE DEFAULT 0);
 INSERT INTO MBR310 VALUES ('AGRICULTURE', 4000), ('MANUFACTURING', 2500);
@@ -107,10 +107,58 @@ INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR310', 2, 'N', 'Y', 'AMOUNT', 'D', ''
 INSERT INTO EFASS_ROWMAJOR VALUES ('MBR310', '-1', 'All rows', 'N', 0, '+');
 
 -- MBR410, Type4: liquidity items, one row of values laid out by EFASS_ROWMAJOR
-INSERT INTO efass_rptset VALUES ('MBR410', 'Liquidity items', 'MBR410', '', '', 'MONTHLY', 'N', '', '', '', '', '',
+INSERT INTO efass_rptset VALUES ('MBR410', 'Liquidity items', 'MBR410', '', '', 'MONTHLY     ', 'N', '', '', '', '', '',
   'Type4', 3, 0, '', '', 0, 'MBR410', '', '', '', '', '', '', 3, 'CODE', 0);
 CREATE TABLE MBR410 (CASH DOUBLE DEFAULT 0, BALANCES_WITH_BANKS DOUBLE DEFAULT 0, TREASURY_BILLS DOUBLE DEFAULT 0);
 INSERT INTO MBR410 VALUES (1500, 2500, 4000);
 INSERT INTO EFASS_ROWMAJOR VALUES ('MBR410', '10', 'CASH', 'Y', 1, '+');
 INSERT INTO EFASS_ROWMAJOR VALUES ('MBR410', '20', 'BALANCES WITH BANKS', 'Y', 2, '+');
 INSERT INTO EFASS_ROWMAJOR VALUES ('MBR410', '30', 'TREASURY BILLS', 'Y', 3, '+');
+
+-- Selection criteria of the core-banking accounts (GetSelectionCrit, parseUSParam)
+INSERT INTO efass_USPARAM VALUES ('CURRENT', 'I05 CA.', 'Current accounts');
+INSERT INTO efass_USPARAM VALUES ('SAVINGS', 'I05 SA.', 'Savings accounts');
+INSERT INTO efass_USPARAM VALUES ('DOMICILIARY', 'I08 USD.', 'Accounts in US dollars');
+INSERT INTO efass_USPARAM VALUES ('FIRSTSUFFIX', 'RSX 001,001.', 'Accounts with suffix 001');
+INSERT INTO efass_USPARAM VALUES ('ADEBAYO', 'IBC 000101.', 'Accounts of customer 000101');
+INSERT INTO Efass_ExchangeRates VALUES ('NGN', 1);
+INSERT INTO Efass_ExchangeRates VALUES ('USD', 1500);
+
+-- MBR800: deposits by type, populated from the core-banking system (PopulateConfigTable800)
+INSERT INTO efass_rptset VALUES ('MBR800', 'Deposits by type', 'MBR800', '', '', 'QUARTERLY   ', 'N', '', '', '', '', '',
+  'Type1', 10, 0, '', '', 0, 'MBR800', '', '', '', '', '', '', 0, 'CODE', 0);
+CREATE TABLE MBR800 (CODE TEXT COLLATE NOCASE, DESCRIPTION TEXT COLLATE NOCASE, DEMAND DOUBLE DEFAULT 0,
+  SAVINGS DOUBLE DEFAULT 0, UPTO90DAYS DOUBLE DEFAULT 0, DAYS_91TO180 DOUBLE DEFAULT 0, DAYS_181TO365 DOUBLE DEFAULT 0,
+  OVER365DAYS DOUBLE DEFAULT 0, DOMICILIARY_ACCOUNT DOUBLE DEFAULT 0, TOTAL_DEPOSITS DOUBLE DEFAULT 0);
+INSERT INTO MBR800 (CODE, DESCRIPTION) VALUES ('10', 'PRIVATE SECTOR');
+INSERT INTO EFASS_CONFIG (SEQ_NO, RPTCODE, RPTTYPE, SIGNCOMP, CBNCODE, RPT, FLD0, FLD1)
+  VALUES (1, '>= 0', 'L', '+', '10', 'MBR800', 'CURRENT', 'SAVINGS');
+INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR800', 1, 'C', 'N', 'CODE', 'D', '', '', 'N', '', '', 0, 'N', '', '', '');
+INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR800', 2, 'C', 'N', 'DESCRIPTION', 'D', '', '', 'N', '', '', 0, 'N', '', '', '');
+INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR800', 3, 'N', 'N', 'DEMAND', 'D', '', '', 'N', '', '', 0, 'N', '', '', '');
+INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR800', 4, 'N', 'N', 'SAVINGS', 'D', '', '', 'N', '', '', 0, 'N', '', '', '');
+INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR800', 5, 'N', 'N', 'UPTO90DAYS', 'D', '', '', 'N', '', '', 0, 'N', '', '', '');
+INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR800', 6, 'N', 'N', 'DAYS_91TO180', 'D', '', '', 'N', '', '', 0, 'N', '', '', '');
+INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR800', 7, 'N', 'N', 'DAYS_181TO365', 'D', '', '', 'N', '', '', 0, 'N', '', '', '');
+INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR800', 8, 'N', 'N', 'OVER365DAYS', 'D', '', '', 'N', '', '', 0, 'N', '', '', '');
+INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR800', 9, 'N', 'N', 'DOMICILIARY_ACCOUNT', 'D', '', '', 'N', '', '', 0, 'N', '', '', '');
+INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR800', 10, 'N', 'N', 'TOTAL_DEPOSITS', 'D', '', '', 'N', '', '', 0, 'N', '', '', '');
+INSERT INTO EFASS_ROWMAJOR VALUES ('MBR800', '-1', 'All rows', 'N', 0, '+');
+
+-- MBR900: statement of assets, summed from the general ledger in efass_financials
+INSERT INTO efass_rptset VALUES ('MBR900', 'Statement of assets', 'MBR900', '', '', 'QUARTERLY   ', 'N', '', '', '', '', '',
+  'Type1', 3, 0, '', '', 0, 'MBR900', '', '', '', '', '', '', 0, 'CODE', 0);
+CREATE TABLE MBR900 (CODE TEXT COLLATE NOCASE, DESCRIPTION TEXT COLLATE NOCASE, AMOUNT DOUBLE DEFAULT 0);
+INSERT INTO MBR900 (CODE, DESCRIPTION) VALUES ('10', 'CASH'), ('20', 'LOANS AND ADVANCES'), ('30', 'TOTAL ASSETS');
+INSERT INTO EFASS_CONFIG (SEQ_NO, RPTCODE, RPTTYPE, SIGNCOMP, CBNCODE, RPT) VALUES (1, '1001', 'L', '+', '10', 'MBR900');
+INSERT INTO EFASS_CONFIG (SEQ_NO, RPTCODE, RPTTYPE, SIGNCOMP, CBNCODE, RPT) VALUES (2, '2001', 'L', '+', '20', 'MBR900');
+INSERT INTO EFASS_CONFIG (SEQ_NO, RPTCODE, RPTTYPE, SIGNCOMP, CBNCODE, RPT) VALUES (3, '2002', 'L', '+', '20', 'MBR900');
+INSERT INTO EFASS_CONFIG (SEQ_NO, RPTCODE, RPTTYPE, SIGNCOMP, CBNCODE, RPT) VALUES (4, '10', 'C', '+', '30', 'MBR900');
+INSERT INTO EFASS_CONFIG (SEQ_NO, RPTCODE, RPTTYPE, SIGNCOMP, CBNCODE, RPT) VALUES (5, '20', 'C', '+', '30', 'MBR900');
+INSERT INTO efass_financials (LEDGERCODE, ID, LEDGERDESC, AMT) VALUES ('1001', '1001', 'CASH IN VAULT', 1234567);
+INSERT INTO efass_financials (LEDGERCODE, ID, LEDGERDESC, AMT) VALUES ('2001', '2001', 'TERM LOANS', 2500400);
+INSERT INTO efass_financials (LEDGERCODE, ID, LEDGERDESC, AMT) VALUES ('2002', '2002', 'OVERDRAFTS', 999.6);
+INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR900', 1, 'C', 'N', 'CODE', 'D', '', '', 'N', '', '', 0, 'N', '', '', '');
+INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR900', 2, 'C', 'N', 'DESCRIPTION', 'D', '', '', 'N', '', '', 0, 'N', '', '', '');
+INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR900', 3, 'N', 'N', 'AMOUNT', 'D', '', '', 'N', '', '', 0, 'N', '', '', '');
+INSERT INTO EFASS_ROWMAJOR VALUES ('MBR900', '-1', 'All rows', 'N', 0, '+');
