@@ -27,7 +27,9 @@ Namespace Global.Microsoft.Office.Interop.Excel
                         Dim sheet As New Worksheet
                         While reader.Read()
                             Dim row(reader.FieldCount - 1) As Object
-                            reader.GetValues(row)
+                            For column As Integer = 0 To reader.FieldCount - 1
+                                row(column) = reader.GetValue(column)
+                            Next
                             sheet.Rows.Add(row)
                         End While
                         book.SheetsByName(reader.Name) = sheet

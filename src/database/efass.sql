@@ -162,3 +162,14 @@ INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR900', 1, 'C', 'N', 'CODE', 'D', '', 
 INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR900', 2, 'C', 'N', 'DESCRIPTION', 'D', '', '', 'N', '', '', 0, 'N', '', '', '');
 INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR900', 3, 'N', 'N', 'AMOUNT', 'D', '', '', 'N', '', '', 0, 'N', '', '', '');
 INSERT INTO EFASS_ROWMAJOR VALUES ('MBR900', '-1', 'All rows', 'N', 0, '+');
+
+-- MBR150, Type1: other assets, read from the workbook xls\MBR150.xlsx (sheet MBR150, data from row 2)
+INSERT INTO efass_rptset VALUES ('MBR150', 'Other assets', 'MBR150', '', '', 'MONTHLY     ', 'Y', 'EXCEL', '', '', '', 'MBR150.xlsx',
+  'Type1', 3, 0, '', '', 0, 'MBR150', '', '', '', '', '', '', 0, 'CODE', 0);
+CREATE TABLE MBR150 (CODE TEXT COLLATE NOCASE, DESCRIPTION TEXT COLLATE NOCASE, AMOUNT DOUBLE DEFAULT 0);
+INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR150', 1, 'C', 'Y', 'CODE', 'D', '', '', 'N', '', '', 0, 'N', '', '', '');
+INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR150', 2, 'C', 'Y', 'DESCRIPTION', 'D', '', '', 'N', '', '', 0, 'N', '', '', '');
+INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR150', 3, 'N', 'Y', 'AMOUNT', 'D', '', '', 'N', '', '', 2, 'N', '', '', '');
+INSERT INTO EFASS_ROWMAJOR VALUES ('MBR150', '10', 'PREPAYMENTS', 'Y', 1, '+');
+INSERT INTO EFASS_ROWMAJOR VALUES ('MBR150', '20', 'PROVISION FOR OTHER ASSETS', 'Y', 2, '-');
+INSERT INTO EFASS_ROWMAJOR VALUES ('MBR150', '30', 'SUNDRY DEBTORS', 'Y', 3, '+');
