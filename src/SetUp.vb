@@ -119,10 +119,10 @@ Partial Public Class SetUp
                 ssql = ssql & "  rpt_mo = '" & SqlText(TXTMO.Text) & "', "
             End If
 
-            If IsDBNull(CBOSETID.SelectedText) Then
+            If IsDBNull(CBOSETID.Text) Then
                 ssql = ssql & "  setid = ' ', "
             Else
-                ssql = ssql & "  setid = '" & SqlText(CBOSETID.SelectedText) & "', "
+                ssql = ssql & "  setid = '" & SqlText(CBOSETID.Text) & "', "
             End If
 
             If IsDBNull(TXTEXTSOURCE.Text) Then
@@ -324,9 +324,9 @@ Partial Public Class SetUp
         End If
 
         If IsDBNull(DataGrid1(i, 5)) = True Then
-            CBOSETID.SelectedText = " "
+            CBOSETID.Text = " "
         Else
-            CBOSETID.SelectedText = DataGrid1(i, 5)
+            CBOSETID.Text = DataGrid1(i, 5)
         End If
 
         If IsDBNull(DataGrid1(i, 6)) = True Then
@@ -545,10 +545,10 @@ Partial Public Class SetUp
             End If
 
 
-            If IsDBNull(CBOSETID.SelectedText) Then
+            If IsDBNull(CBOSETID.Text) Then
                 ssql1 = ssql1 & "' ', "
             Else
-                ssql1 = ssql1 & "'" & SqlText(CBOSETID.SelectedText) & "', "
+                ssql1 = ssql1 & "'" & SqlText(CBOSETID.Text) & "', "
             End If
 
 
@@ -666,15 +666,15 @@ Partial Public Class SetUp
             Else
                 ssql1 = ssql1 & "'" & SqlText(TXTTERPTR.Text) & "', "
             End If
-            ' NOOFROWMAJOR is the 26th and last value, so no comma follows before the closing
-            ' bracket.
+            ' NOOFROWMAJOR is the 26th value. CODEFLD and NOOFEXTRAFIELDS, which this screen does
+            ' not show, follow it with 'CODE' and 0.
             If IsDBNull(TXTROWMAJOR.Text) Or Trim(TXTROWMAJOR.Text) = "" Then
                 ssql1 = ssql1 & "  0 "
             Else
 
                 ssql1 = ssql1 & Val(TXTROWMAJOR.Text)
             End If
-            ssql1 = ssql1 & " ) "
+            ssql1 = ssql1 & ", 'CODE', 0 ) "
             Try
 
                 ' One inserted row counts as saved; any other count, or an exception, is reported

@@ -18,6 +18,7 @@ Public Class frmMappings
     Private Sub frmMappings_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim cnn As New OleDb.OleDbConnection(global_cnn_str)
         cur_no_of_breakdown = 1
+        cnn.Open()
         Dim odr As OleDb.OleDbDataReader = execute_reader("select distinct rptcode from efass_rptset order by rptcode", cnn)
         While odr.Read
             If IsDBNull(odr("rptcode")) = False Then

@@ -3,8 +3,12 @@
 -- 7-digit CYYMMDD numbers (1261130 is 30 November 2026), codes are text.
 CREATE DATABASE kaplink;
 CREATE DATABASE rmg;
-CREATE USER 'efass'@'localhost' IDENTIFIED BY 'efass';
-CREATE USER 'efass'@'127.0.0.1' IDENTIFIED BY 'efass';
+-- The objects browser (EfassObjects) sends the password in single quotes, which the bank's driver
+-- took off; this user takes it either way.
+CREATE USER 'efass'@'localhost' IDENTIFIED VIA mysql_native_password USING PASSWORD('efass')
+  OR mysql_native_password USING PASSWORD('''efass''');
+CREATE USER 'efass'@'127.0.0.1' IDENTIFIED VIA mysql_native_password USING PASSWORD('efass')
+  OR mysql_native_password USING PASSWORD('''efass''');
 GRANT ALL ON kaplink.* TO 'efass'@'localhost';
 GRANT ALL ON rmg.* TO 'efass'@'localhost';
 GRANT ALL ON kaplink.* TO 'efass'@'127.0.0.1';

@@ -48,7 +48,7 @@ Public Class TestData
     ' (or OK, or its only button).
     Private Shared Sub Closer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Closer.Tick
         For Each f As Form In Application.OpenForms
-            If f.Modal AndAlso f.Visible Then
+            If f.Modal AndAlso f.Visible AndAlso (f.GetType().Name = "MessageBoxForm" OrElse f.GetType() Is GetType(Form)) Then
                 Dim text As Reflection.FieldInfo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
                 Dim chosen As Button = Nothing
                 If text IsNot Nothing Then Messages.Add(CStr(text.GetValue(f)))
