@@ -349,7 +349,7 @@ Partial Module utility
             .CommandText = "Delete * from " & rpt & "_Hist where RUNDT = '" & rundt & "'"
             .ExecuteNonQuery()
         End With
-        cmd.CommandText = "INSERT INTO " & rpt & "_Hist ( RUNDT )SELECT '" & rundt & "' AS rundt, " & rpt & ".* FROM " & rpt
+        cmd.CommandText = "INSERT INTO " & rpt & "_Hist SELECT '" & rundt & "' AS rundt, " & rpt & ".* FROM " & rpt
         cmd.ExecuteNonQuery()
     End Function
 
@@ -422,7 +422,7 @@ Partial Module utility
 
                 .ExecuteNonQuery()
                 .Parameters.Clear()
-                sql = "INSERT INTO " & destRpt & " ( BRANCHCODE, BRANCHNAME )" & _
+                sql = "INSERT INTO " & destRpt & " " & _
                 "SELECT " & srcRpt & ".*, ? AS branchcode  , ? AS branchName" & _
                 " FROM " & srcRpt
 

@@ -65,3 +65,16 @@ Public Class CoreBankingTests
         Assert.Equal("select 1 from scpf where otmdt > '20261230 ' and x %lastmonthrange%".Replace("%lastmonthrange%", " between 1261001 and 1261031 "), processSQLString("select 1 from %db%.scpf where otmdt > %currentdate+30d% and x %lastmonthrange%", "kaplink"))
     End Sub
 End Class
+
+Public Class LoadDataTests
+    Inherits TestData
+
+    <Fact>
+    Public Sub MarkRecordsSetsTheGlLineOfEachListedId()
+        Dim lines As String = Path.Combine(Folder, "GLLINECONT.txt")
+        File.WriteAllLines(lines, New String() {"2001*L20", "2002 * L21", "NOSUCHID*L99"})
+        MarkRecords("*", lines)
+        Dim marked As DataTable = filldataset(global_cnn_str, "select ID, LINE from efass_financials order by ID", "t").Tables(0)
+        Assert.Equal("1001=|2001=L20|2002=L21", String.Join("|", marked.Rows.Cast(Of DataRow).Select(Function(r) r("ID") & "=" & r("LINE").ToString())))
+    End Sub
+End Class
