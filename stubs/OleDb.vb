@@ -203,6 +203,8 @@ Namespace Global.System.Data.OleDb
         Private Function ToSqlite() As SqliteCommand
             Dim sql As New StringBuilder
             Dim text As String = Regex.Replace(CommandText, "\bDELETE\s+\*\s+FROM\b", "DELETE FROM", RegexOptions.IgnoreCase)
+            ' Numbered column names in an INSERT's column list are bracketed.
+            text = Regex.Replace(text, "(\bINSERT\s+INTO\s+\S+\s*\()([^)]*)", Function(m) m.Groups(1).Value & Regex.Replace(m.Groups(2).Value, "\b(\d+)\b", "[$1]"), RegexOptions.IgnoreCase)
             Dim quote As Char = Nothing
             Dim count As Integer = 0
             Dim n As Integer = 0
