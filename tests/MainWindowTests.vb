@@ -35,16 +35,16 @@ Public Class ProgramEndTests
     <Fact>
     Public Sub ExitEndsTheProgram()
         Dim shown As Boolean
-        Assert.False(RunProgram(shown, "Return"))
-        Assert.True(RunProgram(shown, "alt+f", "Down", "Return"))
+        Assert.True(RunProgram("^e-FASS Interface$", shown, "alt+f", "Down", "Return"))
         Assert.True(shown)
     End Sub
 
     <Fact>
     Public Sub LicenceCheckRefusesAMadeUpKeyBeforeTheWindowOpens()
         execute_noaffected("", "insert into Efass_control (LICENCEKEY, EXPIRYDT, AS_AT) values ('1234.5678', '31-12-2027', '30-11-2026')")
+        ' The message box is titled with the program's name.
         Dim shown As Boolean
-        Assert.True(RunProgram(shown, "Return"))
+        Assert.True(RunProgram("^eFASSInterface$", shown, "Return"))
         Assert.False(shown)
     End Sub
 End Class

@@ -73,14 +73,18 @@ Public Class TestData
     End Sub
 
     ''' <summary>
-    ''' Starts the program in a child process on this data folder, types keys into it (xdotool),
-    ''' and tells whether it ended. windowShown says whether its main window had opened.
+    ''' Starts the program in a child process on this data folder, waits for a window named
+    ''' windowName (xdotool), types keys into it, and tells whether the program then ended.
+    ''' mainShown says whether the main window had opened by then.
     ''' </summary>
-    Public Shared Function RunProgram(ByRef windowShown As Boolean, ByVal ParamArray keys() As String) As Boolean
+    Public Shared Function RunProgram(ByVal windowName As String, ByRef mainShown As Boolean, ByVal ParamArray keys() As String) As Boolean
         Dim program As Process = Process.Start(New ProcessStartInfo("mono", "eFASSInterface.exe") With {.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory, .UseShellExecute = False})
-        Threading.Thread.Sleep(8000)
-        Dim search As Process = Process.Start(New ProcessStartInfo("xdotool", "search --name ""e-FASS Interface""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        windowShown = search.StandardOutput.ReadToEnd().Trim() <> ""
+        Dim limit As Date = Now.AddSeconds(60)
+        While Not WindowExists(windowName) AndAlso Now < limit
+            Threading.Thread.Sleep(500)
+        End While
+        Threading.Thread.Sleep(1000)
+        mainShown = WindowExists("^e-FASS Interface$")
         For Each key As String In keys
             Process.Start("xdotool", "key " & key).WaitForExit()
             Threading.Thread.Sleep(500)
@@ -88,6 +92,11 @@ Public Class TestData
         If program.WaitForExit(10000) Then Return True
         program.Kill()
         Return False
+    End Function
+
+    Private Shared Function WindowExists(ByVal name As String) As Boolean
+        Dim search As Process = Process.Start(New ProcessStartInfo("xdotool", "search --name """ & name & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Return search.StandardOutput.ReadToEnd().Trim() <> ""
     End Function
 
     ''' <summary>Runs the window's message loop until done() holds or the time is up.</summary>
