@@ -73,18 +73,19 @@ Public Class TestData
     End Sub
 
     ''' <summary>
-    ''' Starts the program in a child process on this data folder, waits for a window named
+    ''' Starts the program in a child process on this data folder, waits for a new window named
     ''' windowName (xdotool), types keys into it, and tells whether the program then ended.
-    ''' mainShown says whether the main window had opened by then.
+    ''' mainShown says whether a new main window had opened by then.
     ''' </summary>
     Public Shared Function RunProgram(ByVal windowName As String, ByRef mainShown As Boolean, ByVal ParamArray keys() As String) As Boolean
+        Dim before As New List(Of String)(Windows(windowName).Concat(Windows("^e-FASS Interface$")))
         Dim program As Process = Process.Start(New ProcessStartInfo("mono", "eFASSInterface.exe") With {.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory, .UseShellExecute = False})
         Dim limit As Date = Now.AddSeconds(60)
-        While Not WindowExists(windowName) AndAlso Now < limit
+        While Windows(windowName).Except(before).Count() = 0 AndAlso Now < limit
             Threading.Thread.Sleep(500)
         End While
         Threading.Thread.Sleep(1000)
-        mainShown = WindowExists("^e-FASS Interface$")
+        mainShown = Windows("^e-FASS Interface$").Except(before).Count() > 0
         For Each key As String In keys
             Process.Start("xdotool", "key " & key).WaitForExit()
             Threading.Thread.Sleep(500)
@@ -94,9 +95,9 @@ Public Class TestData
         Return False
     End Function
 
-    Private Shared Function WindowExists(ByVal name As String) As Boolean
+    Private Shared Function Windows(ByVal name As String) As String()
         Dim search As Process = Process.Start(New ProcessStartInfo("xdotool", "search --name """ & name & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Return search.StandardOutput.ReadToEnd().Trim() <> ""
+        Return search.StandardOutput.ReadToEnd().Split(New Char() {vbLf(0)}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
     ''' <summary>Runs the window's message loop until done() holds or the time is up.</summary>
