@@ -8,9 +8,8 @@ Public Class TestData
     Public Shared ReadOnly Source As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "src"))
     Public Shared ReadOnly Folder As String = DataSubdirectory()
 
-    ''' <summary>What each message box said, in order; every box is answered with Answer.</summary>
+    ''' <summary>What each message box said, in order.</summary>
     Public Shared Messages As New List(Of String)
-    Public Shared Answer As String = "Yes"
     Public Shared Typed As String = ""
     Private Shared WithEvents Closer As Timer
 
@@ -28,7 +27,6 @@ Public Class TestData
         Environment.SetEnvironmentVariable("ODBCINI", Path.GetFullPath(Path.Combine(Source, "..", "stubs", "odbc.ini")))
         loadinitialsettings()
         Messages.Clear()
-        Answer = "Yes"
         If Closer Is Nothing Then
             Closer = New Timer With {.Interval = 50}
             Closer.Start()
@@ -44,7 +42,7 @@ Public Class TestData
     End Sub
 
     ' A message box or input box runs its own message loop, so this timer ticks while one is
-    ' open: it notes the box's text, types Typed into an input box, and presses its Answer button
+    ' open: it notes the box's text, types Typed into an input box, and presses its Yes button
     ' (or OK, or its only button).
     Private Shared Sub Closer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Closer.Tick
         For Each f As Form In Application.OpenForms
@@ -55,7 +53,7 @@ Public Class TestData
                 For Each c As Control In f.Controls
                     If TypeOf c Is Label Then Messages.Add(c.Text)
                     If TypeOf c Is TextBox Then c.Text = Typed
-                    If TypeOf c Is Button AndAlso (chosen Is Nothing OrElse c.Text.Replace("&", "") = Answer OrElse c.Text = "OK") Then chosen = CType(c, Button)
+                    If TypeOf c Is Button AndAlso (chosen Is Nothing OrElse c.Text.Replace("&", "") = "Yes" OrElse c.Text = "OK") Then chosen = CType(c, Button)
                 Next
                 chosen.PerformClick()
                 Exit For
@@ -100,12 +98,4 @@ Public Class TestData
         Return search.StandardOutput.ReadToEnd().Split(New Char() {vbLf(0)}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
-    ''' <summary>Runs the window's message loop until done() holds or the time is up.</summary>
-    Public Shared Sub WaitFor(ByVal done As Func(Of Boolean))
-        Dim limit As Date = Now.AddSeconds(20)
-        While Not done() AndAlso Now < limit
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-    End Sub
 End Class
