@@ -2,7 +2,6 @@
 ' members that the program calls, under their own names, compiled into the program. They hand the
 ' program's Jet SQL on to SQLite through Mono.Data.Sqlite, on the file that the connection
 ' string's Data Source names.
-Imports System.Collections.Generic
 Imports System.Data.Common
 Imports System.IO
 Imports System.Text

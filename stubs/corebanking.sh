@@ -1,17 +1,16 @@
 #!/usr/bin/env bash
 # Stand-in for the bank's core-banking server (DSN kaplink) and the provisions server (DSN RMG):
 # a MariaDB server on this machine only, on a socket and 127.0.0.1:3307. Creates its data folder
-# when missing, loads corebanking.sql, and starts it; safe to run twice. The DSNs are in odbc.ini
-# beside this file (export ODBCINI=<this folder>/odbc.ini). Its data folder is /tmp/efass-corebanking.
+# (/tmp/efass-corebanking) when missing, starts it, and loads corebanking.sql afresh; safe to run
+# twice. The DSNs are in odbc.ini beside this file (export ODBCINI=<this folder>/odbc.ini).
 set -e
 here=$(cd "$(dirname "$0")" && pwd)
 data=/tmp/efass-corebanking
 sock=$data/mysqld.sock
-if [ ! -f "$data/mysql" ]; then
+if [ ! -f "$data/installed" ]; then
   mkdir -p "$data"
   mariadb-install-db --datadir="$data/db" --user=root --auth-root-authentication-method=normal >/dev/null
-  touch "$data/mysql"
-  fresh=1
+  touch "$data/installed"
 fi
 if ! mariadb-admin --socket="$sock" -uroot ping >/dev/null 2>&1; then
   mariadbd --datadir="$data/db" --socket="$sock" --port=3307 --bind-address=127.0.0.1 \
@@ -21,6 +20,4 @@ if ! mariadb-admin --socket="$sock" -uroot ping >/dev/null 2>&1; then
     sleep 1
   done
 fi
-if [ -n "$fresh" ]; then
-  mariadb --socket="$sock" -uroot < "$here/corebanking.sql"
-fi
+mariadb --socket="$sock" -uroot < "$here/corebanking.sql"

@@ -1,6 +1,9 @@
 -- Schema and sample rows of the core-banking stand-in (database kaplink) and the provisions
 -- stand-in (database rmg). Amounts are in minor units (the program divides by 100), dates are
 -- 7-digit CYYMMDD numbers (1261130 is 30 November 2026), codes are text.
+DROP DATABASE IF EXISTS kaplink;
+DROP DATABASE IF EXISTS rmg;
+DROP USER IF EXISTS 'efass'@'localhost', 'efass'@'127.0.0.1';
 CREATE DATABASE kaplink;
 CREATE DATABASE rmg;
 -- The objects browser (EfassObjects) sends the password in single quotes, which the bank's driver

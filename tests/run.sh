@@ -4,6 +4,6 @@
 set -e
 cd "$(dirname "$0")/.."
 bash stubs/corebanking.sh
-dotnet build tests/eFASSInterface.Tests.vbproj -nologo -v q
+dotnet build tests/eFASSInterface.Tests.vbproj -nologo -v q -clp:ErrorsOnly
 cd tests/bin/run
 MONO_IOMAP=all ODBCINI=$PWD/../../../stubs/odbc.ini xvfb-run -a mono xunit.console.exe eFASSInterface.Tests.dll -parallel none "$@"
