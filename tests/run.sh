@@ -6,4 +6,8 @@ cd "$(dirname "$0")/.."
 bash stubs/corebanking.sh
 dotnet build tests/eFASSInterface.Tests.vbproj -nologo -v q -clp:ErrorsOnly
 cd tests/bin/run
-MONO_IOMAP=all ODBCINI=$PWD/../../../stubs/odbc.ini xvfb-run -a mono xunit.console.exe eFASSInterface.Tests.dll -parallel none "$@"
+status=0
+MONO_IOMAP=all ODBCINI=$PWD/../../../stubs/odbc.ini xvfb-run -a mono xunit.console.exe eFASSInterface.Tests.dll \
+  -parallel none -xml results.xml "$@" || status=$?
+sed -n 's/.*<assembly [^>]*passed="\([0-9]*\)" failed="\([0-9]*\)".*/\1 passed, \2 failed/p' results.xml
+exit $status
