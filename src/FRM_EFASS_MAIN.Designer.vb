@@ -289,7 +289,7 @@ Partial Class FRM_EFASS_MAIN
         Me.lblinstitution.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblinstitution.Location = New System.Drawing.Point(400, 0)
         Me.lblinstitution.Name = "lblinstitution"
-        Me.lblinstitution.Size = New System.Drawing.Size(320, 16)
+        Me.lblinstitution.Size = New System.Drawing.Size(320, 20)
         Me.lblinstitution.TabIndex = 3
         Me.lblinstitution.Text = "-"
         '
@@ -298,7 +298,7 @@ Partial Class FRM_EFASS_MAIN
         Me.Label2.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label2.Location = New System.Drawing.Point(304, 2)
         Me.Label2.Name = "Label2"
-        Me.Label2.Size = New System.Drawing.Size(80, 14)
+        Me.Label2.Size = New System.Drawing.Size(80, 20)
         Me.Label2.TabIndex = 2
         Me.Label2.Text = "Institution:"
         '
@@ -307,7 +307,7 @@ Partial Class FRM_EFASS_MAIN
         Me.lblas_at.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblas_at.Location = New System.Drawing.Point(170, 3)
         Me.lblas_at.Name = "lblas_at"
-        Me.lblas_at.Size = New System.Drawing.Size(128, 16)
+        Me.lblas_at.Size = New System.Drawing.Size(128, 20)
         Me.lblas_at.TabIndex = 1
         Me.lblas_at.Text = "-"
         '
