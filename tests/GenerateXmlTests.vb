@@ -16,6 +16,14 @@ Public Class GenerateXmlTests
         Return File.ReadAllText(Path.Combine(Folder, "XMLOutput", AS_AT, rpt & ".xml")).Replace(vbCr, "")
     End Function
 
+    Private Function Validated(ByVal rpt As String) As String
+        Dim f As New CONVERTDATA
+        f.Show()
+        f.cboname.SelectedItem = rpt
+        f.Button4.PerformClick()
+        Return Messages.Last()
+    End Function
+
     <Fact>
     Public Sub TickingAGroupTicksItsReturns()
         Dim f As New frmGenerateXML
@@ -34,6 +42,7 @@ Public Class GenerateXmlTests
         Assert.Contains("<CODE>20</CODE>" & vbLf & "<DESCRIPTION>LOANS AND ADVANCES</DESCRIPTION>" & vbLf & "<AMOUNT >2501</AMOUNT >", XmlOf("MBR900"))
         Assert.Contains("<CODE>30</CODE>" & vbLf & "<DESCRIPTION>TOTAL ASSETS</DESCRIPTION>" & vbLf & "<AMOUNT >3736</AMOUNT >", XmlOf("MBR900"))
         Assert.Equal("10,CASH,1235", File.ReadAllLines(Path.Combine(Folder, "CSVUpload", "MBR900.csv"))(0))
+        Assert.Equal("XML File Succesfully vaildated......", Validated("MBR900"))
     End Sub
 
     <Fact>
@@ -41,6 +50,7 @@ Public Class GenerateXmlTests
         Generate("MBR800")
         Assert.Contains("<DEMAND>1100</DEMAND>" & vbLf & "<SAVINGS>375</SAVINGS>", XmlOf("MBR800"))
         Assert.Contains("<TOTAL_DEPOSITS >1475</TOTAL_DEPOSITS >", XmlOf("MBR800"))
+        Assert.Equal("XML File Succesfully vaildated......", Validated("MBR800"))
     End Sub
 End Class
 
