@@ -35,8 +35,15 @@ Public Class ProgramEndTests
     <Fact>
     Public Sub ExitEndsTheProgram()
         Dim shown As Boolean
-        Assert.True(RunProgram("^e-FASS Interface$", shown, "alt+f", "Down", "Return"))
+        Assert.True(RunProgram("^e-FASS Interface$", shown, "key alt+f", "key Down", "key Return"))
         Assert.True(shown)
+    End Sub
+
+    <Fact>
+    Public Sub LogoffEndsTheProgram()
+        ' Logoff is the third visible toolbar button of the window at 22,22.
+        Dim shown As Boolean
+        Assert.True(RunProgram("^e-FASS Interface$", shown, "mousemove 108 60 click 1"))
     End Sub
 
     <Fact>
@@ -44,7 +51,7 @@ Public Class ProgramEndTests
         execute_noaffected("", "insert into Efass_control (LICENCEKEY, EXPIRYDT, AS_AT) values ('1234.5678', '31-12-2027', '30-11-2026')")
         ' The message box is titled with the program's name.
         Dim shown As Boolean
-        Assert.True(RunProgram("^eFASSInterface$", shown, "Return"))
+        Assert.True(RunProgram("^eFASSInterface$", shown, "key Return"))
         Assert.False(shown)
     End Sub
 End Class

@@ -72,10 +72,11 @@ Public Class TestData
 
     ''' <summary>
     ''' Starts the program in a child process on this data folder, waits for a new window named
-    ''' windowName (xdotool), types keys into it, and tells whether the program then ended.
+    ''' windowName, gives it the xdotool commands (keys, clicks), and tells whether the program then
+    ''' ended.
     ''' mainShown says whether a new main window had opened by then.
     ''' </summary>
-    Public Shared Function RunProgram(ByVal windowName As String, ByRef mainShown As Boolean, ByVal ParamArray keys() As String) As Boolean
+    Public Shared Function RunProgram(ByVal windowName As String, ByRef mainShown As Boolean, ByVal ParamArray commands() As String) As Boolean
         Dim before As New List(Of String)(Windows(windowName).Concat(Windows("^e-FASS Interface$")))
         Dim program As Process = Process.Start(New ProcessStartInfo("mono", "eFASSInterface.exe") With {.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory, .UseShellExecute = False})
         Dim limit As Date = Now.AddSeconds(60)
@@ -84,8 +85,10 @@ Public Class TestData
         End While
         Threading.Thread.Sleep(1000)
         mainShown = Windows("^e-FASS Interface$").Except(before).Count() > 0
-        For Each key As String In keys
-            Process.Start("xdotool", "key " & key).WaitForExit()
+        ' Without a window manager the keyboard goes to the window under the pointer.
+        Process.Start("xdotool", "mousemove --window " & Windows(windowName).Except(before).FirstOrDefault() & " 5 5").WaitForExit()
+        For Each command As String In commands
+            Process.Start("xdotool", command).WaitForExit()
             Threading.Thread.Sleep(500)
         Next
         If program.WaitForExit(10000) Then Return True
