@@ -17,9 +17,6 @@ Namespace Global.System.Data.OleDb
         Private dataFile As String
         Friend Inner As SqliteConnection
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal connectionString As String)
             Me.ConnectionString = connectionString
         End Sub
@@ -116,9 +113,6 @@ Namespace Global.System.Data.OleDb
         Public ParameterName As String
         Public Value As Object
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal name As String, ByVal value As Object)
             ParameterName = name
             Me.Value = value
@@ -154,10 +148,6 @@ Namespace Global.System.Data.OleDb
         Public Overrides Property UpdatedRowSource As UpdateRowSource
 
         Public Sub New()
-        End Sub
-
-        Public Sub New(ByVal cmdText As String)
-            CommandText = cmdText
         End Sub
 
         Public Sub New(ByVal cmdText As String, ByVal connection As OleDbConnection)
