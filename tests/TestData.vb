@@ -19,14 +19,14 @@ Public Class TestData
         Next
         Directory.CreateDirectory(Path.Combine(Folder, "CSVUpload"))
         Directory.CreateDirectory(Path.Combine(Folder, "XMLOutput"))
-        For Each name As String In New String() {"database", "SCHEMAS", "Footer", "sample", "xls", "inputs"}
+        For Each name As String In New String() {"database", "SCHEMAS", "Footer", "sample", "xls"}
             If Directory.Exists(Path.Combine(Source, name)) Then CopyFolder(Path.Combine(Source, name), Path.Combine(Folder, name))
         Next
         File.Copy(Path.Combine(Source, "E-FASS-Interface.ini"), Path.Combine(Folder, "E-FASS-Interface.ini"), True)
         File.Copy(Path.Combine(Source, "Guidelines.txt"), Path.Combine(Folder, "Guidelines.txt"), True)
-        Environment.SetEnvironmentVariable("ODBCINI", Path.GetFullPath(Path.Combine(Source, "..", "stubs", "odbc.ini")))
         loadinitialsettings()
         Messages.Clear()
+        Typed = ""
         If Closer Is Nothing Then
             Closer = New Timer With {.Interval = 50}
             Closer.Start()
