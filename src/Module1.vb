@@ -90,6 +90,7 @@ Module Module1
         Dim Report_Name As String
         Dim Key As String
         Dim Value As String
+        Dim Equals As Integer
         i = 1
         j = 1
         k = 1
@@ -106,9 +107,10 @@ Module Module1
             Debug.WriteLine(Report_Name)
             reports(1, i) = Report_Name
             i = i + 1
-            If InStr(Report_Name, "=") > 0 Then
-                Key = Trim(Left(Report_Name, InStr(Report_Name, "=") - 1))
-                Value = Mid(Report_Name, InStr(Report_Name, "=") + 1)
+            Equals = InStr(Report_Name, "=")
+            If Equals > 0 Then
+                Key = Trim(Left(Report_Name, Equals - 1))
+                Value = Mid(Report_Name, Equals + 1)
                 Select Case UCase(Key)
                     Case "INST_CODE" : INST_CODE = Value
                     Case "INST_NAME" : INST_NAME = Value
