@@ -41,9 +41,9 @@ Public Class ProgramEndTests
 
     <Fact>
     Public Sub LogoffEndsTheProgram()
-        ' Logoff is the third visible toolbar button of the window at 22,22.
+        ' Logoff is the third visible toolbar button.
         Dim shown As Boolean
-        Assert.True(RunProgram("^e-FASS Interface$", shown, "mousemove 108 60 click 1"))
+        Assert.True(RunProgram("^e-FASS Interface$", shown, "mousemove --window %window 86 38", "click 1"))
     End Sub
 
     <Fact>

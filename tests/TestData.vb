@@ -72,9 +72,8 @@ Public Class TestData
 
     ''' <summary>
     ''' Starts the program in a child process on this data folder, waits for a new window named
-    ''' windowName, gives it the xdotool commands (keys, clicks), and tells whether the program then
-    ''' ended.
-    ''' mainShown says whether a new main window had opened by then.
+    ''' windowName, gives it the xdotool commands (keys, clicks; %window is that window), and tells
+    ''' whether the program then ended. mainShown says whether a new main window had opened by then.
     ''' </summary>
     Public Shared Function RunProgram(ByVal windowName As String, ByRef mainShown As Boolean, ByVal ParamArray commands() As String) As Boolean
         Dim before As New List(Of String)(Windows(windowName).Concat(Windows("^e-FASS Interface$")))
@@ -83,12 +82,13 @@ Public Class TestData
         While Windows(windowName).Except(before).Count() = 0 AndAlso Now < limit
             Threading.Thread.Sleep(500)
         End While
-        Threading.Thread.Sleep(1000)
+        Threading.Thread.Sleep(2000)
         mainShown = Windows("^e-FASS Interface$").Except(before).Count() > 0
+        Dim shown As String = Windows(windowName).Except(before).FirstOrDefault()
         ' Without a window manager the keyboard goes to the window under the pointer.
-        Process.Start("xdotool", "mousemove --window " & Windows(windowName).Except(before).FirstOrDefault() & " 5 5").WaitForExit()
+        Process.Start("xdotool", "mousemove --window " & shown & " 5 5").WaitForExit()
         For Each command As String In commands
-            Process.Start("xdotool", command).WaitForExit()
+            Process.Start("xdotool", command.Replace("%window", shown)).WaitForExit()
             Threading.Thread.Sleep(500)
         Next
         If program.WaitForExit(10000) Then Return True
