@@ -26,9 +26,6 @@ Public Class FRM_EFASS_MAIN
         'Instantiate the new document object.
         CurrentForm = New validation
 
-        'Show the new document.
-        CurrentForm.Show()
-
         'Make the new document a MDI child of this document.
         CurrentForm.MdiParent = Me
 
@@ -44,9 +41,6 @@ Public Class FRM_EFASS_MAIN
         'Instantiate the new document object.
         CurrentForm = New INI
 
-        'Show the new document.
-        CurrentForm.Show()
-
         'Make the new document a MDI child of this document.
         CurrentForm.MdiParent = Me
 
@@ -57,9 +51,6 @@ Public Class FRM_EFASS_MAIN
     Private Sub MenuItem7_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem7.Click
         'Instantiate the new document object.
         CurrentForm = New SetUp
-
-        'Show the new document.
-        CurrentForm.Show()
 
         'Make the new document a MDI child of this document.
         CurrentForm.MdiParent = Me
@@ -72,9 +63,6 @@ Public Class FRM_EFASS_MAIN
         'Instantiate the new document object.
         CurrentForm = New setup2
 
-        'Show the new document.
-        CurrentForm.Show()
-
         'Make the new document a MDI child of this document.
         CurrentForm.MdiParent = Me
 
@@ -85,9 +73,6 @@ Public Class FRM_EFASS_MAIN
     Private Sub MenuItem16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem16.Click
         'Instantiate the new document object.
         CurrentForm = New frmabout
-
-        'Show the new document.
-        CurrentForm.Show()
 
         'Make the new document a MDI child of this document.
         CurrentForm.MdiParent = Me
@@ -100,9 +85,6 @@ Public Class FRM_EFASS_MAIN
         'Instantiate the new document object.
         CurrentForm = New Guidelines
 
-        'Show the new document.
-        CurrentForm.Show()
-
         'Make the new document a MDI child of this document.
         CurrentForm.MdiParent = Me
 
@@ -113,9 +95,6 @@ Public Class FRM_EFASS_MAIN
     Private Sub MenuItem253_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem253.Click
         'Instantiate the new document object.
         CurrentForm = New CONVERTDATA
-
-        'Show the new document.
-        CurrentForm.Show()
 
         'Make the new document a MDI child of this document.
         CurrentForm.MdiParent = Me
@@ -128,9 +107,6 @@ Public Class FRM_EFASS_MAIN
         'Instantiate the new document object.
         CurrentForm = New mapping
 
-        'Show the new document.
-        CurrentForm.Show()
-
         'Make the new document a MDI child of this document.
         CurrentForm.MdiParent = Me
 
@@ -141,9 +117,6 @@ Public Class FRM_EFASS_MAIN
 
         'Instantiate the new document object.
         CurrentForm = New validation
-
-        'Show the new document.
-        CurrentForm.Show()
 
         'Make the new document a MDI child of this document.
         CurrentForm.MdiParent = Me
@@ -166,9 +139,6 @@ Public Class FRM_EFASS_MAIN
                 'Instantiate the new document object.
                 CurrentForm = New mapping
 
-                'Show the new document.
-                CurrentForm.Show()
-
                 'Make the new document a MDI child of this document.
                 CurrentForm.MdiParent = Me
 
@@ -179,9 +149,6 @@ Public Class FRM_EFASS_MAIN
 
                 CurrentForm = New CONVERTDATA
 
-                'Show the new document.
-                CurrentForm.Show()
-
                 'Make the new document a MDI child of this document.
                 CurrentForm.MdiParent = Me
 
@@ -191,9 +158,6 @@ Public Class FRM_EFASS_MAIN
             Case "Generalvalidation"
 
                 CurrentForm = New validation
-
-                'Show the new document.
-                CurrentForm.Show()
 
                 'Make the new document a MDI child of this document.
                 CurrentForm.MdiParent = Me
@@ -206,9 +170,6 @@ Public Class FRM_EFASS_MAIN
 
                 CurrentForm = New SetUp
 
-                'Show the new document.
-                CurrentForm.Show()
-
                 'Make the new document a MDI child of this document.
                 CurrentForm.MdiParent = Me
 
@@ -217,7 +178,6 @@ Public Class FRM_EFASS_MAIN
 
                 ' Opens the same window as the Generate XML menu item.
                 CurrentForm = New frmGenerateXML
-                CurrentForm.Show()
                 CurrentForm.MdiParent = Me
                 CurrentForm.Show()
             ' End stops the process at once, without running Dispose or Finalize. Any open child
@@ -231,14 +191,12 @@ Public Class FRM_EFASS_MAIN
 
     Private Sub MenuItem257_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem257.Click
         CurrentForm = New frmMappings
-        CurrentForm.Show()
         CurrentForm.MdiParent = Me
         CurrentForm.Show()
     End Sub
 
     Private Sub MenuItem258_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem258.Click
         CurrentForm = New EfassObjects
-        CurrentForm.Show()
         CurrentForm.MdiParent = Me
         CurrentForm.Show()
     End Sub
@@ -246,7 +204,6 @@ Public Class FRM_EFASS_MAIN
     Private Sub MenuItem259_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem259.Click
         ' Opens the same window as the GenerateXML toolbar button.
         CurrentForm = New frmGenerateXML
-        CurrentForm.Show()
         CurrentForm.MdiParent = Me
         CurrentForm.Show()
 
@@ -254,14 +211,12 @@ Public Class FRM_EFASS_MAIN
 
     Private Sub mnuExchRate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExchRate.Click
         CurrentForm = New frmExchangeRates
-        CurrentForm.Show()
         CurrentForm.MdiParent = Me
         CurrentForm.Show()
     End Sub
 
     Private Sub mnuSetup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSetup.Click
         CurrentForm = New frmSetups
-        CurrentForm.Show()
         CurrentForm.MdiParent = Me
         CurrentForm.Show()
     End Sub

@@ -27,6 +27,15 @@ Public Class MainWindowTests
         Assert.Equal(New String() {"ConvertData", "GenerateXML", "Logoff"}, buttons.ToArray())
         Assert.Equal("30-11-2026|00999 - SAMPLE BANK PLC", labels)
     End Sub
+
+    <Fact>
+    Public Sub ConvertDataOpenedFromTheMenuListsEachReturnOnce()
+        Dim main As New FRM_EFASS_MAIN
+        main.Show()
+        main.MenuItem253.PerformClick()
+        Dim reports As String() = CType(CurrentForm, CONVERTDATA).cboname.Items.Cast(Of Object).Select(Function(o) o.ToString()).ToArray()
+        Assert.Equal(New String() {"MBR100", "MBR150", "MBR200", "MBR310", "MBR410", "MBR800", "MBR900"}, reports)
+    End Sub
 End Class
 
 Public Class ProgramEndTests
