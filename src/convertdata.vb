@@ -978,7 +978,8 @@ Public Class CONVERTDATA
             MsgBox("Pls select a report...")
             Return
         End If
-        Call Button1_Click(sender, e) ' save the data first before convert
+        ' save the data first before convert, but not over the breakdowns that >>Next has completed
+        If StrComp(M_RPTSET_RPT_TYPE, "Type2") <> 0 Or cmdnext.Enabled Then Call Button1_Click(sender, e)
         ConvertToXML(cboname.Text)
 
     End Sub

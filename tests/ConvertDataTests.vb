@@ -48,17 +48,20 @@ Public Class ConvertDataTests
     End Sub
 
     <Fact>
-    Public Sub Type2NextWritesEachBreakdown()
+    Public Sub Type2ConvertKeepsTheBreakdownsThatNextWrote()
         Dim f As CONVERTDATA = Open("MBR200")
         Assert.Equal("2", f.txtscreen.Text)
         f.txtitem1.Text = "0001"
+        CType(f.DataGrid1.DataSource, DataTable).Rows(0)("AMOUNT") = 1111
         f.cmdnext.PerformClick()
         f.txtitem1.Text = "0002"
+        CType(f.DataGrid1.DataSource, DataTable).Rows(1)("AMOUNT") = 750
         f.cmdnext.PerformClick()
         Assert.Equal("Breakdown completed proceed with conversion...", Messages.Last())
-        Assert.Equal("#0001," & vbLf & "CA,1000.00" & vbLf & "SA,500.00" & vbLf & "#0002," & vbLf & "CA,1000.00" & vbLf & "SA,500.00" & vbLf, File.ReadAllText(Path.Combine(Folder, "CSVUpload", "MBR200.csv")).Replace(vbCr, ""))
-        ConvertToXML("MBR200")
-        Assert.Contains("<BRANCH>0002</BRANCH>", XmlOf("MBR200"))
+        f.Button2.PerformClick()
+        Assert.Equal("#0001," & vbLf & "CA,1111.00" & vbLf & "SA,500.00" & vbLf & "#0002," & vbLf & "CA,1000.00" & vbLf & "SA,750.00" & vbLf, File.ReadAllText(Path.Combine(Folder, "CSVUpload", "MBR200.csv")).Replace(vbCr, ""))
+        Dim xml As String = XmlOf("MBR200")
+        Assert.Matches("(?s)<BRANCH>0001</BRANCH>.*1111\.00.*<BRANCH>0002</BRANCH>.*750\.00", xml)
         f.Button4.PerformClick()
         Assert.Equal("XML File Succesfully vaildated......", Messages.Last())
     End Sub
