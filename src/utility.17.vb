@@ -409,10 +409,10 @@ Partial Module utility
                     If (get_datatype(Trim(rpt), Module1.i) = "N") Then
                         Try
                             If get_decimalpos(Trim(rpt), Module1.i) = 0 Then
-                                values_str = Format(getSignedValue(Trim(rpt), line, Val(values_str)), "###############0")
+                                values_str = Format(Val(values_str), "###############0")
                             End If
                             If get_decimalpos(Trim(rpt), Module1.i) = 2 Then
-                                values_str = Format(getSignedValue(Trim(rpt), line, Val(values_str)), "###################0.00")
+                                values_str = Format(Val(values_str), "###################0.00")
                             End If
 
 
@@ -615,9 +615,11 @@ Partial Module utility
     Public Function GetDataSource(ByVal rpt As String, ByRef reporttype As String, ByRef data_source As String, ByRef library As String, ByRef file As String, ByRef member As String) As Boolean
         Dim cnn As New OleDb.OleDbConnection(global_cnn_str)
         Dim dtr As OleDb.OleDbDataReader
+        Dim cmd As New OleDb.OleDbCommand("select * from efass_rptset where rptcode = ?", cnn)
         GetDataSource = False
         cnn.Open()
-        dtr = execute_reader("select * from efass_rptset where rptcode = '" & Trim(rpt).Replace("'", "''") & "'", cnn)
+        cmd.Parameters.Add("@rptcode", Trim(rpt))
+        dtr = cmd.ExecuteReader()
         If dtr.Read() Then
             If Trim(dtr.Item("EXTSOURCE") & "") = "Y" Then
                 reporttype = Trim(dtr.Item("DATASOURCE") & "")
@@ -639,19 +641,22 @@ Partial Module utility
         Dim dtr As OleDb.OleDbDataReader
         Dim col As Integer
         Dim sql_str As String = ""
+        Dim cmd As New OleDb.OleDbCommand("", cnn)
         PopulateTable(rpt)
         cnn.Open()
         dtr = execute_reader("select * from " & QuoteTableName(rpt), cnn)
         For col = 0 To dtr.FieldCount - 1
             If dtr.GetFieldType(col) Is GetType(Double) Or dtr.GetFieldType(col) Is GetType(Decimal) Then
-                sql_str = sql_str & ", [" & dtr.GetName(col) & "] = round([" & dtr.GetName(col) & "], " & digits & ")"
+                sql_str = sql_str & ", [" & dtr.GetName(col) & "] = round([" & dtr.GetName(col) & "], ?)"
+                cmd.Parameters.Add("@digits", digits)
             End If
         Next
         dtr.Close()
-        cnn.Close()
         If sql_str <> "" Then
-            execute_noaffected("", "update " & QuoteTableName(rpt) & " set " & sql_str.Substring(2))
+            cmd.CommandText = "update " & QuoteTableName(rpt) & " set " & sql_str.Substring(2)
+            cmd.ExecuteNonQuery()
         End If
+        cnn.Close()
     End Function
 
     ''' <summary>

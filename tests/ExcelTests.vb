@@ -6,14 +6,16 @@ Public Class ExcelTests
     End Function
 
     <Fact>
-    Public Sub DownloadFillsTheTableFromTheWorkbookSigned()
+    Public Sub DownloadFillsTheTableAsTheWorkbookHasItAndConvertSignsOnce()
         Dim f As New CONVERTDATA
         f.Show()
         f.cboname.SelectedItem = "MBR150"
         f.Button7.PerformClick()
         Assert.StartsWith("Uploaded ", Messages.First())
-        Assert.Equal("10=12500.5,20=-3000,30=800.25", Amounts())
+        Assert.Equal("10=12500.5,20=3000,30=800.25", Amounts())
         Assert.Equal(3, CType(f.DataGrid1.DataSource, DataTable).Rows.Count)
+        f.Button2.PerformClick()
+        Assert.Matches("<CODE>20</CODE>\s*<DESCRIPTION>[^<]*</DESCRIPTION>\s*<AMOUNT ?>-3000.00</AMOUNT ?>", File.ReadAllText(Path.Combine(Folder, "XMLOutput", AS_AT, "MBR150.xml")))
     End Sub
 
     <Fact>
@@ -29,8 +31,8 @@ Public Class ExcelTests
         f.Show()
         f.clbName.SetItemChecked(f.clbName.FindString("MBR150"), True)
         f.Button1.PerformClick()
-        Assert.Equal("10=12500.5,20=-3000,30=800.25", Amounts())
-        Assert.Contains("<DESCRIPTION>SUNDRY DEBTORS</DESCRIPTION>", File.ReadAllText(Path.Combine(Folder, "XMLOutput", AS_AT, "MBR150.xml")))
+        Assert.Equal("10=12500.5,20=3000,30=800.25", Amounts())
+        Assert.Matches("<CODE>20</CODE>\s*<DESCRIPTION>[^<]*</DESCRIPTION>\s*<AMOUNT ?>-3000.00</AMOUNT ?>", File.ReadAllText(Path.Combine(Folder, "XMLOutput", AS_AT, "MBR150.xml")))
         Assert.Equal("Finished", Messages.Last())
     End Sub
 End Class
