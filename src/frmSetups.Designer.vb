@@ -32,6 +32,7 @@ Partial Class frmSetups
         Me.DataGrid1.HeaderForeColor = System.Drawing.SystemColors.ControlText
         Me.DataGrid1.Location = New System.Drawing.Point(8, 48)
         Me.DataGrid1.Name = "DataGrid1"
+        Me.DataGrid1.ReadOnly = True
         Me.DataGrid1.Size = New System.Drawing.Size(560, 344)
         Me.DataGrid1.TabIndex = 0
         '

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Lists the code and desc rows of a validation table, picked from those that
+''' Lists the rows of a validation table, whatever its columns, picked from those that
 ''' EFASS_FIELDMAPPINGS.VALIDATETABLE names (item_validate checks the data against them).
 ''' </summary>
 Public Class validation
@@ -11,7 +11,7 @@ Public Class validation
 
     Private Sub CBOTABLE_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CBOTABLE.SelectedIndexChanged
         If Trim(Me.CBOTABLE.Text) <> "" Then
-            Me.DataGrid1.DataSource = filldataset(global_cnn_str, "SELECT code, [desc] FROM [" & Trim(Me.CBOTABLE.Text) & "]", "codes").Tables(0)
+            Me.DataGrid1.DataSource = filldataset(global_cnn_str, "SELECT * FROM [" & Trim(Me.CBOTABLE.Text) & "]", "codes").Tables(0)
         End If
     End Sub
 

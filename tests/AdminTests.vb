@@ -34,7 +34,8 @@ Public Class AdminTests
         Assert.Contains("QUARTERLY   ", f.CBOSETID.Items.Cast(Of Object).Select(Function(o) o.ToString()))
         f.TXTCODE.Text = "MBR999"
         f.TXTRPTDESC.Text = "TEST RETURN"
-        f.CBOSETID.Text = "QUARTERLY   "
+        f.CBOSETID.SelectedItem = "QUARTERLY   "
+        Assert.Equal("Quarterly returns", f.lblsetid.Text)
         f.TXTRPTTYPE.Text = "Type1"
         f.txtnoofdetails.Text = "3"
         f.Button5.PerformClick()
@@ -116,10 +117,14 @@ Public Class AdminTests
 
     <Fact>
     Public Sub NewWindowsListTheirTables()
+        execute_noaffected("", "update EFASS_FIELDMAPPINGS set VALIDATETABLE = 'EFASS_CODETABLE' where REPORTCODE = 'MBR150' and FIELDPOSITION = 1")
         Dim v As validation = CType(Opened(Main.MenuItem256), validation)
         v.CBOTABLE.SelectedIndex = 0
         Assert.Equal("EFASS_ACCOUNTTYPES", v.CBOTABLE.Text)
         Assert.Equal(3, CType(v.DataGrid1.DataSource, DataTable).Rows.Count)
+        ' A validation table without a DESC column shows all its columns.
+        v.CBOTABLE.SelectedIndex = 1
+        Assert.Equal(6, CType(v.DataGrid1.DataSource, DataTable).Rows.Count)
         Dim rates As frmExchangeRates = CType(Opened(Main.mnuExchRate), frmExchangeRates)
         Assert.Equal(1500.0, CType(rates.DataGrid1.DataSource, DataTable).Rows(1)("Rate"))
         Dim setups As frmSetups = CType(Opened(Main.mnuSetup), frmSetups)

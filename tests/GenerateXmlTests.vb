@@ -25,13 +25,14 @@ Public Class GenerateXmlTests
     End Function
 
     <Fact>
-    Public Sub TickingAGroupTicksItsReturns()
+    Public Sub TickingTheGroupsTicksOnlyTheReturnsGenerateFills()
         Dim f As New frmGenerateXML
         f.Show()
-        Dim quarterly As Integer = f.clbrptGroup.FindString("QUARTERLY")
-        f.clbrptGroup.SetItemChecked(quarterly, True)
-        f.clbrptGroup.SelectedIndex = quarterly
-        Assert.Equal(New String() {"MBR800", "MBR900"}, f.clbName.CheckedItems.Cast(Of Object).Select(Function(o) o.ToString()).ToArray())
+        For group As Integer = 0 To f.clbrptGroup.Items.Count - 1
+            f.clbrptGroup.SetItemChecked(group, True)
+            f.clbrptGroup.SelectedIndex = group
+        Next
+        Assert.Equal(New String() {"MBR150", "MBR800", "MBR900"}, f.clbName.CheckedItems.Cast(Of Object).Select(Function(o) o.ToString()).ToArray())
     End Sub
 
     <Fact>

@@ -16,7 +16,7 @@ CREATE TABLE efass_rptset (
   TER_TBL_PARM_PTR TEXT COLLATE NOCASE, NOOFROWMAJOR INTEGER,
   CODEFLD TEXT COLLATE NOCASE DEFAULT 'CODE', NOOFEXTRAFIELDS INTEGER DEFAULT 0);
 
-CREATE TABLE Efass_rptgroup (SETID TEXT COLLATE NOCASE, DESCRIPTION TEXT COLLATE NOCASE);
+CREATE TABLE Efass_rptgroup (SETID TEXT COLLATE RTRIM, DESCRIPTION TEXT COLLATE NOCASE);
 CREATE TABLE rpt_type (TYPEID TEXT COLLATE NOCASE, DESCRIPTION TEXT COLLATE NOCASE);
 
 CREATE TABLE EFASS_FIELDMAPPINGS (
@@ -77,12 +77,13 @@ INSERT INTO rpt_type VALUES ('Type2', 'Column major with breakdowns');
 INSERT INTO rpt_type VALUES ('Type3', 'Column major with further tables');
 INSERT INTO rpt_type VALUES ('Type4', 'Row major');
 
--- Sample returns
+-- Sample returns: the groups hold the returns that Generate XML fills; those made on the Convert
+-- Data screen have the set id ONSCREEN, which no group lists.
 INSERT INTO Efass_rptgroup VALUES ('MONTHLY     ', 'Monthly returns');
 INSERT INTO Efass_rptgroup VALUES ('QUARTERLY   ', 'Quarterly returns');
 
 -- MBR100, Type1: deposits by branch, downloaded from the core-banking system (DSN kaplink)
-INSERT INTO efass_rptset VALUES ('MBR100', 'Deposits by branch', 'MBR100', '', '', 'MONTHLY     ', 'N', 'kaplink', 'efass', 'efass',
+INSERT INTO efass_rptset VALUES ('MBR100', 'Deposits by branch', 'MBR100', '', '', 'ONSCREEN    ', 'N', 'kaplink', 'efass', 'efass',
   'select scab as code, concat(''BRANCH '', scab) as description, sum(scbal + scsuma) / 100 as amount from scpf group by scab order by scab',
   '', 'Type1', 3, 0, '', '', 0, 'MBR100', '', '', '', '', '', '', 0, 'CODE', 0);
 CREATE TABLE MBR100 (CODE TEXT COLLATE NOCASE, DESCRIPTION TEXT COLLATE NOCASE, AMOUNT DOUBLE DEFAULT 0);
@@ -92,7 +93,7 @@ INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR100', 3, 'N', 'Y', 'AMOUNT', 'D', ''
 INSERT INTO EFASS_ROWMAJOR VALUES ('MBR100', '-1', 'All rows', 'N', 0, '+');
 
 -- MBR200, Type2: deposit breakdowns, one per branch (>>Next), entered on screen
-INSERT INTO efass_rptset VALUES ('MBR200', 'Deposit breakdown by branch', 'MBR200', '', '', 'MONTHLY     ', 'N', '', '', '', '', '',
+INSERT INTO efass_rptset VALUES ('MBR200', 'Deposit breakdown by branch', 'MBR200', '', '', 'ONSCREEN    ', 'N', '', '', '', '', '',
   'Type2', 2, 1, '', '', 1, 'MBR200', '', '', '', '', '', '', 0, 'CODE', 0);
 CREATE TABLE MBR200 (CODE TEXT COLLATE NOCASE, AMOUNT DOUBLE DEFAULT 0);
 INSERT INTO MBR200 VALUES ('CA', 1000), ('SA', 500);
@@ -106,7 +107,7 @@ CREATE TABLE EFASS_ACCOUNTTYPES (CODE TEXT COLLATE NOCASE, "DESC" TEXT COLLATE N
 INSERT INTO EFASS_ACCOUNTTYPES VALUES ('CA', 'Current accounts'), ('SA', 'Savings accounts'), ('DA', 'Domiciliary accounts');
 
 -- MBR310, Type3: loans by sector, with a summary asked for on conversion and a footer
-INSERT INTO efass_rptset VALUES ('MBR310', 'Loans by sector', 'MBR310', '', '', 'MONTHLY     ', 'N', '', '', '', '', '',
+INSERT INTO efass_rptset VALUES ('MBR310', 'Loans by sector', 'MBR310', '', '', 'ONSCREEN    ', 'N', '', '', '', '', '',
   'Type3', 2, 0, '', '', 0, 'MBR310', '', '', '', '', 'MBR310,4', '', 0, 'CODE', 0);
 CREATE TABLE MBR310 (CODE TEXT COLLATE NOCASE, AMOUNT DOUBLE DEFAULT 0);
 INSERT INTO MBR310 VALUES ('AGRICULTURE', 4000), ('MANUFACTURING', 2500);
@@ -115,7 +116,7 @@ INSERT INTO EFASS_FIELDMAPPINGS VALUES ('MBR310', 2, 'N', 'Y', 'AMOUNT', 'D', ''
 INSERT INTO EFASS_ROWMAJOR VALUES ('MBR310', '-1', 'All rows', 'N', 0, '+');
 
 -- MBR410, Type4: liquidity items, one row of values laid out by EFASS_ROWMAJOR
-INSERT INTO efass_rptset VALUES ('MBR410', 'Liquidity items', 'MBR410', '', '', 'MONTHLY     ', 'N', '', '', '', '', '',
+INSERT INTO efass_rptset VALUES ('MBR410', 'Liquidity items', 'MBR410', '', '', 'ONSCREEN    ', 'N', '', '', '', '', '',
   'Type4', 3, 0, '', '', 0, 'MBR410', '', '', '', '', '', '', 3, 'CODE', 0);
 CREATE TABLE MBR410 (CASH DOUBLE DEFAULT 0, BALANCES_WITH_BANKS DOUBLE DEFAULT 0, TREASURY_BILLS DOUBLE DEFAULT 0);
 INSERT INTO MBR410 VALUES (1500, 2500, 4000);
