@@ -340,7 +340,7 @@ Partial Module utility
 
     Public Function PopulateFromExcel(ByVal xlFile As String, ByVal rpt As String)
         Dim values_str As String
-        Dim line, fld_str, value_str As String
+        Dim fld_str, value_str As String
         Dim col, curr_row, cols, mx As Integer
         Dim cnn As OleDb.OleDbConnection
         Dim insertCmd As OleDb.OleDbCommand
@@ -392,7 +392,6 @@ Partial Module utility
 
             col = 1
             While sheet.Cells.Item(curr_row, col).value <> Nothing
-                line = CType(sheet.Cells(curr_row, 1).value, String)
 
                 For Module1.i = 1 To mx
 
