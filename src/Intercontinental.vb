@@ -377,6 +377,7 @@ Module Intercontinental
                     strt = DataSubdirectory() & "\XMLOutput\" & AS_AT & "\" & rpt.Trim & ".xml"
                     If Not File.Exists(CSVFILE) Then
                         MsgBox("Pls save the required file and try again....")
+                        Exit Function
                     End If
                     If File.Exists(strt) Then
                         File.Delete(strt)
@@ -428,6 +429,7 @@ Module Intercontinental
                                     Next r
                                     If Not rpt_found Then
                                         MsgBox("Kindly setup this report in the description section of your ini file...")
+                                        XmlWriter.Close()
                                         Exit Function
                                     End If
                                 Case "INST_CODE", "BDC_HOTEL_CODE"
@@ -659,6 +661,7 @@ Module Intercontinental
                         Catch
                             MsgBox("Error deleting unconculded file...")
                         End Try
+                        XmlWriter.Close()
                         Exit Function
                     End If
 
@@ -810,6 +813,8 @@ end_of_report:
                                             Next r
                                             If Not rpt_found Then
                                                 MsgBox("Kindly setup this report in the description section of your ini file...")
+                                                FileClose(2)
+                                                XmlWriter.Close()
                                                 Exit Function
                                             End If
                                         Case "INST_CODE", "BDC_HOTEL_CODE"
@@ -960,6 +965,10 @@ end_of_report:
                                     End If
                                 Next ctr
                             Loop
+                        Else
+                            ' Lines before the first header record are skipped.
+                            str = LineInput(2)
+                            Continue Do
                         End If
 
                         XmlWriter.WriteRaw("</BODY>")
@@ -979,6 +988,8 @@ end_of_report:
                             XmlWriter.WriteRaw(vbCrLf) ' always supply the vbcrlf char when writing large text
                         Else
                             MsgBox("Missing Footer file, pls specify a valid file in report configuration settion....")
+                            FileClose(2)
+                            XmlWriter.Close()
                             Exit Function
                         End If
 end_of_report2:
@@ -1038,6 +1049,7 @@ end_of_report2:
                     'First process the header area
                     If Not File.Exists(CSVFILE) Then
                         MsgBox("Pls save the required file and try again....")
+                        Exit Function
                     End If
                     If File.Exists(strt) Then
                         File.Delete(strt)
@@ -1084,6 +1096,7 @@ end_of_report2:
                                     Next r
                                     If Not rpt_found Then
                                         MsgBox("Kindly setup this report in the description section of your ini file...")
+                                        XmlWriter.Close()
                                         Exit Function
                                     End If
                                 Case "INST_CODE", "BDC_HOTEL_CODE"
@@ -1247,6 +1260,8 @@ end_of_report2:
                         Next ct
 8080:
                     Loop
+                    ' a file that ends without a summary record has none to process
+                    If Not Mid(Trim(ll2), 1, 2) = "##" Then GoTo 8082
                     ' process the summary records, the values are supplied by the user
 8081:
                     ll2 = Mid(ll2.Trim, 3, ll2.Length - 3)
@@ -1303,10 +1318,12 @@ end_of_report2:
                         If Not Mid(ll2.Trim, 1, 2) = "##" Then
                             MsgBox("Unexpected Data in input file, a summary field expected but not found....")
                             FileClose(2)
+                            XmlWriter.Close()
                             Exit Function
                         End If
                         GoTo 8081
                     Loop
+8082:
                     FileClose(2)
                     XmlWriter.WriteRaw("</BODY>")
                     XmlWriter.WriteRaw(vbCrLf) ' always supply the vbcrlf char when writing large text
@@ -1330,6 +1347,7 @@ end_of_report2:
                         Catch
                             MsgBox("Error deleting unconculded file...")
                         End Try
+                        XmlWriter.Close()
                         Exit Function
                     End If
 
@@ -1390,6 +1408,7 @@ end_of_report3:
                     'First process the header area
                     If Not File.Exists(CSVFILE) Then
                         MsgBox("Pls save the required file and try again....")
+                        Exit Function
                     End If
                     Dim LineCounter As Integer
                     If File.Exists(strt) Then
@@ -1436,6 +1455,7 @@ end_of_report3:
                                     Next r
                                     If Not rpt_found Then
                                         MsgBox("Kindly setup this report in the description section of your ini file...")
+                                        XmlWriter.Close()
                                         Exit Function
                                     End If
                                 Case "INST_CODE", "BDC_HOTEL_CODE"
@@ -1625,6 +1645,7 @@ end_of_report3:
                         Catch
                             MsgBox("Error deleting unconculded file...")
                         End Try
+                        XmlWriter.Close()
                         Exit Function
                     End If
 end_of_report4:
@@ -1638,6 +1659,7 @@ end_of_report4:
             End Select
         Catch ex As Exception
             MessageBox.Show(ex.Message)
+            FileClose(2)
         End Try
     End Function
     Function GenerateBreakDowns(ByVal rpt As String, ByVal datatable2 As DataTable, ByVal no_of_breakdown As Integer, ByVal fldVal As String)
@@ -1686,6 +1708,7 @@ end_of_report4:
             For j = 1 To (M_RPTSET_NOOFDETAILS - 1)
                 If Not IsDBNull(datatable2.Rows(i)(j - 1)) Then
                     If get_datatype(Trim(rpt), j) = "N" Then
+                        itemvalue = datatable2.Rows(i)(j - 1)
                         'insert into consistent format
                         Try
                             If get_decimalpos(Trim(rpt), j) = 0 Then
@@ -1860,7 +1883,7 @@ end_of_report4:
                         scan = "0000"
                         scas = ""
                         sals = "'" & scan & "',"
-                        sals = sals & "'" & rd.GetString(12).Replace("'", "") & "',"
+                        sals = sals & "'" & rd.GetString(0).Replace("'", "") & "',"
                         sals = sals & "'" & rd.GetString(3).Replace("'", "") & "',"
                         sals = sals & "'" & rd.GetString(4) & "',"
                         sals = sals & "'" & scas & "',"

@@ -51,7 +51,7 @@ Partial Public Class mapping
             MsgBox("Error in application: " & ex.Message)
 
         Finally
-
+            global_reporting_cnn.Close()
         End Try
     End Function
     ''' <summary>
@@ -86,7 +86,7 @@ Partial Public Class mapping
             MsgBox(ex.Message)
 
         Finally
-
+            global_reporting_cnn.Close()
         End Try
 
 
@@ -279,7 +279,7 @@ Partial Public Class mapping
 
         End If
 
-        If DataGrid1.Item(RowIndex, 3) = "Y" Then
+        If DataGrid1.Item(RowIndex, 3).ToString = "Y" Then
             CHKEDITABLE.Checked = True
         Else
             CHKEDITABLE.Checked = False
@@ -333,7 +333,7 @@ Partial Public Class mapping
         End If
 
 
-        CBOSTATUS.Text = DataGrid1.Item(RowIndex, 15)
+        If Not IsDBNull(DataGrid1.Item(RowIndex, 15)) Then CBOSTATUS.Text = DataGrid1.Item(RowIndex, 15)
 
     End Sub
 
@@ -451,7 +451,7 @@ Partial Public Class mapping
             TXTROWDESC.Text = DataGrid2.Item(RowIndex, 2)
         End If
 
-        If DataGrid2.Item(RowIndex, 3) = "Y" Then
+        If DataGrid2.Item(RowIndex, 3).ToString = "Y" Then
             CHKEDIT.Checked = True
         Else
             CHKEDIT.Checked = False

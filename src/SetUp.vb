@@ -290,7 +290,7 @@ Partial Public Class SetUp
         ' Columns are read by position 0 to 25, so the boxes depend on the column order of
         ' efass_rptset as returned by SELECT *. Reordering the table's columns moves values into
         ' the wrong boxes.
-        Dim reportcode As String = DataGrid1(i, 0)
+        Dim reportcode As String = DataGrid1(i, 0) & ""
         TXTCODE.Text = reportcode
         ' The code of a loaded row is locked because it is the key the UPDATE matches on; Clear
         ' unlocks it for a new entry.
@@ -487,6 +487,7 @@ Partial Public Class SetUp
         Dim dr As OleDbDataReader
         cnn.Open()
         dr = execute_reader("select setid,description from Efass_rptgroup", cnn)
+        CBOSETID.Items.Clear()
         While dr.Read
             ' Groups with a null setid are not offered; only the first selected column is used,
             ' the description is not read here.

@@ -54,6 +54,7 @@ Public Class frmMappings
         Catch
             MsgBox("Error pls check the base table if it exist..." & Err.Description)
         Finally
+            con.Close()
         End Try
     End Sub
 
@@ -70,10 +71,10 @@ Public Class frmMappings
         Dim dtbl As New DataTable
         con.Open()
         Dim sel As String = "Select * from efass_config where rpt = ? and cbncode = ?"
-        ' Column 0 of the base table holds the line code matched against cbncode; appending ""
-        ' turns a DBNull cell into an empty string.
-        Dim cbncode As String = dtgRPT.Item(dtgRPT.CurrentCell.RowNumber, 0) & ""
         Try
+            ' Column 0 of the base table holds the line code matched against cbncode; appending ""
+            ' turns a DBNull cell into an empty string.
+            Dim cbncode As String = dtgRPT.Item(dtgRPT.CurrentCell.RowNumber, 0) & ""
             dtadpt.SelectCommand = New OleDb.OleDbCommand(sel, con)
             dtadpt.SelectCommand.Parameters.AddWithValue("?", Trim(cboname.Text))
             dtadpt.SelectCommand.Parameters.AddWithValue("?", cbncode)
@@ -83,6 +84,7 @@ Public Class frmMappings
         Catch
             MsgBox("Error pls check the base table if it exist..." & Err.Description)
         Finally
+            con.Close()
         End Try
     End Sub
 
@@ -101,6 +103,7 @@ Public Class frmMappings
         Catch
             MsgBox("Error pls check the base table if it exist..." & Err.Description)
         Finally
+            con.Close()
         End Try
     End Sub
 

@@ -79,13 +79,13 @@ Partial Public Class frmMappingsModify
             End With
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Function
 
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
-        ' btnSave already closes the dialog with OK. Resetting to None when validation fails keeps
-        ' the form open so the user can correct the input.
+        ' btnSave already closes the dialog with OK. Resetting to None when validation fails, the
+        ' save is declined or it fails keeps the form open so the user can correct the input.
         DialogResult = DialogResult.OK
 
         If ValidateData() = False Then
@@ -172,7 +172,10 @@ Partial Public Class frmMappingsModify
 
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
+                DialogResult = DialogResult.None
             End Try
+        Else
+            DialogResult = DialogResult.None
         End If
 
 

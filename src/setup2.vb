@@ -73,6 +73,8 @@ Public Class setup2
             .Dispose()
             myDataTable2 = Nothing
         End With
+        myConn.Close()
+        myConn2.Close()
 
     End Sub
 

@@ -362,6 +362,7 @@ Partial Module utility
             cmd.Connection.Close()
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
         ' Runs after the Try block whether or not it completed, since the Catch takes every
@@ -585,16 +586,13 @@ Partial Module utility
 
                         End Select
 
-                        ' Pass 0 maps as in PopulateConfigTable800. Pass 1 writes amt0 and pass 2
-                        ' writes amt1.
+                        ' Pass 0 writes rptAmt, or amt5 for 'M'. Pass 1 writes amt0 and pass 2
+                        ' writes amt1, so 'V' and 'S2' rows keep their pass 0 value in rptAmt.
                         If i = 0 Then
 
                             ConfNo = "rptAmt"
                             If rs.Item("rpttype") = "M" Then
                                 ConfNo = "amt5"
-                            End If
-                            If rs.Item("rpttype") = "V" Or rs.Item("rpttype") = "S2" Then
-                                ConfNo = "amt1"
                             End If
 
                         Else
@@ -626,7 +624,7 @@ Partial Module utility
             cmd.Connection.Close()
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
         Call GetTotals(rpt)

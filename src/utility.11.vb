@@ -598,6 +598,7 @@ Partial Module utility
                     Catch ex As Exception
 
                     End Try
+                    amt = 0
                     If Not dr1.IsDBNull(1) Then
                         ' Decimal columns are read directly. Other types are parsed with Val,
                         ' which yields 0 when the text has no leading number.

@@ -125,7 +125,7 @@ Partial Module utility
             sign = ocmd.ExecuteScalar()
             ' A missing row or an empty sign forces the amount positive. "-" negates it, and any
             ' other sign leaves it as passed, including negative.
-            If Convert.IsDBNull(sign) Or sign = Nothing Then
+            If Convert.IsDBNull(sign) OrElse sign = Nothing Then
                 amt = Math.Abs(amt)
             ElseIf sign = "-" Then
                 amt *= -1
@@ -248,6 +248,8 @@ Partial Module utility
                                 Else
                                     strSQL = "update efass_config SET AMT" & x - 1 & " = AMT" & x - 1 & "+" & value - ret & " where RPTcode = ? AND RPT = ?"
                                 End If
+                                .CommandText = strSQL
+                                .ExecuteNonQuery()
 
                             End If
 
@@ -264,6 +266,7 @@ Partial Module utility
             oCmd.Connection.Close()
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
     End Function

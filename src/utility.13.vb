@@ -186,7 +186,7 @@ Partial Module utility
             ' final sum.
             processCrossRefBreakdowns(rpt)
         Catch ex As System.Exception
-
+            MsgBox(ex.Message)
         End Try
     End Function
 
@@ -238,7 +238,7 @@ Partial Module utility
             End While
 
         Catch ex As Exception
-
+            SQLstr = ""
         End Try
 
         cmdSel.Connection.Close()
@@ -484,7 +484,8 @@ Partial Module utility
             cmdRptCode.Connection.Close()
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
+            cnn.Close()
         End Try
     End Function
 

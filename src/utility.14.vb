@@ -178,7 +178,7 @@ Partial Module utility
             sql = " select d4brar  from %db%.d4pf where (d4brr='" & Convert.ToString(baseInt).Replace("'", "''") & "')"
             sql = processSQLString(sql, glib)
             baseRate = getAmount(sql)
-            If Convert.IsDBNull(baseInt) Then
+            If Convert.IsDBNull(diffInt) Then
                 diffRate = 0
             Else
                 sql = " select d5drar  from %db%.d5pf where (d5drr='" & Convert.ToString(diffInt).Replace("'", "''") & "')"
@@ -186,6 +186,7 @@ Partial Module utility
                 diffRate = getAmount(sql)
             End If
         End If
+        cmd.Connection.Close()
         GetInterestRate = baseRate - diffRate
     End Function
     ''' <summary>

@@ -184,9 +184,8 @@ Partial Module utility
                                 strSQL = "delete from " & rpt
                                 .CommandText = (strSQL)
                                 .ExecuteNonQuery()
-
+                                SNO = 1
                             End If
-                            SNO = 1
                             strSQL = "INSERT INTO " & rpt & " (SL_NO, ACC_NO, CRMS_BORROWERS_CODE_NO, " & _
                                        " NAME_OF_CUSTOMER_OR_ACCOUNT_TITLE, TYPE_OF_ACCOUNT, DATE_FACILITY_GRANTED," & _
                                        " LIMIT_OF_FACILITY_AUTHORISATION, ORIGINAL_EXPIRY_DATE, BALANCE_ON_ACCOUNT_AS_AT_QUARTER_ENDED," & _

@@ -44,7 +44,7 @@ Partial Module utility
                 line = LineInput(1)
                 Debug.WriteLine(line)
                 upload = False
-                If line.Trim.Length > 42 And Not line.StartsWith("LINE") And Not line.StartsWith("  RE000010") And Not line.StartsWith("  AREA NAME") And _
+                If line.Length > 121 And Not line.StartsWith("LINE") And Not line.StartsWith("  RE000010") And Not line.StartsWith("  AREA NAME") And _
                 Not line.StartsWith("        TO:") And Not line.StartsWith("----") Then
                     id_str = ContentType & line.Substring(0, 4)
                     desc = line.Substring(6, 36)
@@ -64,7 +64,7 @@ Partial Module utility
                             .ExecuteNonQuery()
                         End With
                     Catch ex As Exception
-
+                        MsgBox(ex.Message)
                     End Try
 
                 End If
@@ -76,6 +76,8 @@ Partial Module utility
 
         Catch ex As Exception
             MsgBox(ex.Message)
+            FileClose(1)
+            oledb_cmd.Connection.Close()
         End Try
     End Function
 
@@ -451,6 +453,7 @@ Partial Module utility
 
             xbk.Close()
             xlApp.Quit()
+            insertCmd.Connection.Close()
 
 
             xlApp = Nothing
@@ -534,6 +537,8 @@ Partial Module utility
                 line = LineInput(1)
                 Debug.WriteLine(line)
                 items = line.Split(delimeter)
+                ' A blank or short line has fewer fields than its type reads and is skipped.
+                If items.Length < IIf(typeOfDt = TypeOfData.ACCOUNT, 22, 12) Then Continue Do
 
                 With oledb_cmd
                     Select Case typeOfDt

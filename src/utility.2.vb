@@ -23,7 +23,7 @@ Partial Module utility
         'Assumes that mnem is found at first 3 bytes always
         Dim leftStartPos As Integer = 5
         ' The split loop stops only when rightEndPos reaches Len(param), so param needs at least
-        ' five characters.
+        ' five characters. A comma at that last position is a trailing comma.
         Dim rightEndPos As Integer = 5
         Dim kk As Integer = 1
         'first break the params
@@ -35,7 +35,6 @@ Partial Module utility
                 inputParams(kk) = Trim(Mid(param, leftStartPos, rightEndPos - leftStartPos))
                 kk = kk + 1
                 leftStartPos = rightEndPos + 1
-                rightEndPos = leftStartPos
                 commaFlag = True
             End If
             If rightEndPos = Len(param) Then
@@ -175,7 +174,7 @@ Partial Module utility
                     mnemMap = "scan"
                 End If
 
-                If mapping <> "SX" And mapping <> "VA" And mapping <> "05" And mapping <> "BC" And mapping <> "08" And mapping <> "49" Then
+                If mapping <> "SX" And mapping <> "VA" And mapping <> "05" And mapping <> "BC" And mapping <> "08" Then
                     MsgBox("unrecognized mnemonic" + mnem)
                     End
                 End If
@@ -184,11 +183,11 @@ Partial Module utility
                     acct1 = inputParams(jj)
                     acct2 = inputParams(jj + 1)
                     ' Example: "RBC 100,199" yields and ( ( scan >= '100' and scan <= '199' ) ),
-                    ' apart from spacing; X puts not before each pair.
-                    retVar = retVar + msgString + " ( " + mnemMap + " >= '" + Replace(Trim(acct1), "'", "''") + "' and " + mnemMap + " <= '" + Replace(Trim(acct2), "'", "''") + "' ) or "
+                    ' apart from spacing; X puts not before the whole group of pairs.
+                    retVar = retVar + " ( " + mnemMap + " >= '" + Replace(Trim(acct1), "'", "''") + "' and " + mnemMap + " <= '" + Replace(Trim(acct2), "'", "''") + "' ) or "
                 Next jj
                 ' Drops the trailing "or " left by the last pair.
-                retVar = "and ( " + Left(retVar, Len(retVar) - 3) + " ) "
+                retVar = "and " + msgString + "( " + Left(retVar, Len(retVar) - 3) + " ) "
             Else
                 MsgBox("Invalid Mnemonic : " + mnem)
                 End

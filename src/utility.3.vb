@@ -144,6 +144,8 @@ Partial Module utility
                      I = 8
                      ' fld0 is an extra criterion for the rptcode total. fld1 to fld7 fill fld(0)
                      ' to fld(6), and a blank or null field gives an empty string, which stores 0.
+                     ' fld(7) has no field, so Amt7 stores 0.
+                     fld(I - 1) = ""
                      If Convert.IsDBNull(drv.Item("fld0")) Then
                         strSql = GetSelectionCritTrans(drv.Item("rptcode"), glib, "")
                      Else
@@ -287,9 +289,13 @@ Partial Module utility
                         Else
                            selectionStr = GetSelectionCritDOMTrans(drv.Item(ScCCY), glib, "satcd = '920' and sapod %interestcurrentmonthrange%")
 
-                           selectionStr = selectionStr & " GROUP by scccy "
-                           fld(J) = CDbl( _
-                                       GetDOMValue(selectionStr, glib)).ToString()
+                           If selectionStr = "" Then
+                              fld(J) = "0"
+                           Else
+                              selectionStr = selectionStr & " GROUP by scccy "
+                              fld(J) = CDbl( _
+                                          GetDOMValue(selectionStr, glib)).ToString()
+                           End If
                         End If
                      Next
                      useODBC = False
@@ -312,11 +318,15 @@ Partial Module utility
                         If Convert.IsDBNull(drv.Item("fld" & CStr(J).Trim)) Then
                            fld(J) = "0"
                         Else
-                           strSql = GetSelectionCritDOM(drv.Item(ScCCY), drv.Item("RPTTYPE"), glib)
-                           ' Fields are limited to accounts with a positive balance plus scsuma.
-                           selectionStr = strSql & " and (scbal + scsuma) > 0 " & " GROUP by scccy "
-                           fld(J) = CDbl( _
-                                       GetDOMValue(selectionStr, glib)).ToString()
+                           selectionStr = GetSelectionCritDOM(drv.Item(ScCCY), drv.Item("RPTTYPE"), glib)
+                           If selectionStr = "" Then
+                              fld(J) = "0"
+                           Else
+                              ' Fields are limited to accounts with a positive balance plus scsuma.
+                              selectionStr = selectionStr & " and (scbal + scsuma) > 0 " & " GROUP by scccy "
+                              fld(J) = CDbl( _
+                                          GetDOMValue(selectionStr, glib)).ToString()
+                           End If
                         End If
                      Next
                      useODBC = False
@@ -339,10 +349,14 @@ Partial Module utility
                         If Convert.IsDBNull(drv.Item("fld" & CStr(J).Trim)) Then
                            fld(J) = "0"
                         Else
-                           strSql = GetSelectionCritDOM(drv.Item(ScCCY), drv.Item("RPTTYPE"), glib)
-                           selectionStr = strSql & " GROUP by scccy "
-                           fld(J) = CDbl( _
-                                       GetDOMValue(selectionStr, glib)).ToString()
+                           selectionStr = GetSelectionCritDOM(drv.Item(ScCCY), drv.Item("RPTTYPE"), glib)
+                           If selectionStr = "" Then
+                              fld(J) = "0"
+                           Else
+                              selectionStr = selectionStr & " and (scbal + scsuma) < 0 " & " GROUP by scccy "
+                              fld(J) = CDbl( _
+                                          GetDOMValue(selectionStr, glib)).ToString()
+                           End If
                         End If
                      Next
                      useODBC = False

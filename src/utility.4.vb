@@ -268,7 +268,7 @@ Partial Module utility
                             For ictr = 0 To iDest
                                 strSQL = ""
                                 Select Case ictr
-                                    Case 0 : strOBS = connRS("rptcode")
+                                    Case 0 : strOBS = connRS("rptcode").ToString
                                         If Not IsDBNull(connRS("rptcode")) Then strSQL = strOBS
                                         strRfld = "rptAmt"
                                     Case Else : If Not IsDBNull(connRS("FLD" & (ictr - 1).ToString.Trim)) Then
@@ -307,7 +307,7 @@ Partial Module utility
                             ' multiplied by 1000 and written to RPTamt, amt5 and CBNAMT.
                             strSQL = "Select " & connRS("fld1") & "*1000 from " & connRS("rptcode") & " where " & GetRptCodeField(connRS("rptcode")) & " = ?"
 
-                            With connCmd
+                            With connCmdLOOP
                                 .CommandText = strSQL
                                 .Parameters.Clear()
                                 .Parameters.AddWithValue("@code", connRS("fld0"))

@@ -631,7 +631,8 @@ Partial Module utility
 
             FileOpen(1, filename, OpenMode.Input)
             While Not EOF(1)
-                ln = LineInput(1)
+                ' Short and blank lines are padded to the width of the description field.
+                ln = LineInput(1).PadRight(106)
                 Debug.WriteLine(ln)
                 wr = False
 
@@ -669,6 +670,8 @@ Partial Module utility
             FileClose(1)
         Catch ex As Exception
             MsgBox(ex.Message)
+            FileClose(1)
+            cmd.Connection.Close()
         End Try
 
     End Function

@@ -10,8 +10,8 @@ Partial Module utility
 
     ''' <summary>
     ''' Rebuilds table rpt with one row per scan, holding bank and country, then updates that row
-    ''' with per-currency sums and a converted total. No value is returned. Any exception ends the
-    ''' run silently, and rows written so far remain.
+    ''' with per-currency sums and a converted total. No value is returned. Any exception is shown
+    ''' and ends the run, and rows written so far remain.
     ''' </summary>
     Function Populate331(ByVal rpt As String, ByVal glib As String)
 
@@ -274,7 +274,7 @@ Partial Module utility
             a.Connection.Close()
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Function
@@ -537,14 +537,14 @@ Partial Module utility
                 nextPeriod = crit.IndexOf(".", nextPeriod + 1)
             End While
         Catch ex As Exception
-
+            sql_str = ""
         End Try
 
         a.Connection.Close()
 
         ' When no row matched, crit is Nothing and IndexOf throws after the base query is built.
-        ' The base query is then returned with no criteria added.
-        Return sql_str & " group by scan"
+        ' No query is then returned, as GetSelectionCrit does for an unknown code.
+        Return If(sql_str = "", "", sql_str & " group by scan")
     End Function
 
     Function Populate34x(ByVal rpt As String, ByVal glib As String, ByVal numberOfZeroes As Integer)
@@ -681,6 +681,7 @@ Partial Module utility
                                 End If
                             End If
                             previousScan = rs_Entity("scan")
+                            repositoryAMO = 0
 
                             Try
                                 rs_Entity.GetString(1)
@@ -749,7 +750,7 @@ Partial Module utility
             processCrossRefBreakdowns(rpt)
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Function
 

@@ -131,6 +131,7 @@ Partial Module utility
             ' exception earlier skips it.
             processCrossRefBreakdowns(rpt)
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
     End Function
@@ -293,7 +294,9 @@ Partial Module utility
                 End With
             End With
             mbr.Connection.Close()
+            rptCodeT.Connection.Close()
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Function
 

@@ -233,7 +233,7 @@ Partial Module utility
         ' AddMonths crosses the year boundary, so AS_AT 15/01/2024 reads history for "202312".
         prevRunDate = bckday.Year.ToString & bckday.Month.ToString.PadLeft(2, "0")
 
-        ' Any exception ends the run quietly, and updates already made stay in place.
+        ' Any exception is shown and ends the run, and updates already made stay in place.
         Try : line = 0
             cmdr = New OleDbCommand
             With cmdr
@@ -275,7 +275,7 @@ Partial Module utility
             dr.Close()
             cmdr.Connection.Close()
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Function
@@ -346,12 +346,12 @@ Partial Module utility
 
                 '*************************Begin populating percent column of sl_no 1, 2, 5, 6, 7 and 8 of mbr710 table
 
-                percent70600 = Math.Abs(((interest70400 / naira70400) * 12) * 100)  'update "percent" column of sl 5 in mbr710 table.
+                percent70600 = If(naira70400 = 0, 0, Math.Abs(((interest70400 / naira70400) * 12) * 100))  'update "percent" column of sl 5 in mbr710 table.
 
                 updateSqlStr = "UPDATE MBR710" & " SET [PERCENT] = " & Math.Round(CDec(CDbl(percent70600)), 2) & " where sl_no = '" & "5" & "'"
                 .CommandText = updateSqlStr : .ExecuteNonQuery()
 
-                percent70401 = ((naira70600 / naira70400) * 12) * 100
+                percent70401 = If(naira70400 = 0, 0, ((naira70600 / naira70400) * 12) * 100)
                 updateSqlStr = "UPDATE MBR710" & " SET [PERCENT] = " & Math.Round(CDec(CDbl(percent70401)), 2) & " where sl_no = '" & "6" & "'"
                 .CommandText = updateSqlStr : .ExecuteNonQuery()
 
@@ -388,7 +388,7 @@ Partial Module utility
             End With
             Cmd.Connection.Close()
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Function

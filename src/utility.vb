@@ -94,7 +94,7 @@ Partial Module utility
 
         Try
             cn.Open()
-            execute_ODBCreader = cmd.ExecuteReader()
+            execute_ODBCreader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
         Catch ex As Exception
             err_msg = ex.Message
         End Try
@@ -285,8 +285,13 @@ Partial Module utility
                                                 myResults = myResults & myStr & " , "
                                             End While
                                             MsgBox("Unexpected data in input string ..." & vbCrLf & " Expecting : " & myResults)
+                                            cn.Close()
+                                            Exit Function
                                         End If
                                     Catch
+                                        MsgBox("Unexpected data in input string ...")
+                                        cn.Close()
+                                        Exit Function
                                     End Try
                                     cn.Close()
                                 Else
@@ -324,7 +329,7 @@ Partial Module utility
                                                     Try
                                                         dec_v = CDbl(p_inp_str)
                                                         ni_val = dec_v Mod 1
-                                                        str = CStr(ni_val)
+                                                        str = Mid(p_inp_str, InStr(p_inp_str & ".", ".") + 1)
                                                         intpart = dec_v \ 1
                                                         If str.Length <> FIELDMAPPINGS_NOOFDECIMALS(i) And FIELDMAPPINGS_NOOFDECIMALS(i) > 0 Then
                                                             MsgBox("Unexpected number of decimal, pls check your data...")
@@ -430,7 +435,7 @@ Partial Module utility
                     .ExecuteNonQuery()
                 End With
             Catch ex As Exception
-
+                MsgBox(ex.Message)
             End Try
 
         End While
