@@ -31,7 +31,8 @@ Public Class AdminTests
     Public Sub ReportAdminAddsThenSavesAReturn()
         Dim f As SetUp = CType(Opened(Main.MenuItem7), SetUp)
         f.Button4.PerformClick()
-        Assert.Contains("QUARTERLY   ", f.CBOSETID.Items.Cast(Of Object).Select(Function(o) o.ToString()))
+        f.Button4.PerformClick()
+        Assert.Single(f.CBOSETID.Items.Cast(Of Object).Where(Function(o) o.ToString() = "QUARTERLY   "))
         f.TXTCODE.Text = "MBR999"
         f.TXTRPTDESC.Text = "TEST RETURN"
         f.CBOSETID.SelectedItem = "QUARTERLY   "
@@ -44,6 +45,9 @@ Public Class AdminTests
         Assert.Equal(New String() {"Record Saved...", "Record Saved..."}, Messages.ToArray())
         Dim saved As DataRow = Rows("select * from efass_rptset where rptcode = 'MBR999'")(0)
         Assert.Equal("RENAMED RETURN|QUARTERLY   |Type1|3", saved("RPT_DESC") & "|" & saved("SETID") & "|" & saved("RPT_TYPE") & "|" & saved("NOOFDETAILS"))
+        ' The grid's empty new-entry row shows a blank code.
+        f.DataGrid1.CurrentCell = New DataGridCell(CType(f.DataGrid1.DataSource, DataTable).Rows.Count, 0)
+        Assert.Equal("", f.TXTCODE.Text)
     End Sub
 
     <Fact>
@@ -55,6 +59,8 @@ Public Class AdminTests
 
     <Fact>
     Public Sub MappingRulesAddsAndDeletesFieldMappingsAndRows()
+        execute_noaffected("", "insert into EFASS_FIELDMAPPINGS (REPORTCODE, FIELDPOSITION, DESCRIPTION, H_D_S_REGION) values ('MBR100', 9, 'NULLS', 'D')")
+        execute_noaffected("", "insert into EFASS_ROWMAJOR (RPTCODE, ROWID, ROWDESC, SEQNO) values ('MBR410', '50', 'NULL ROW', 5)")
         Dim f As mapping = CType(Opened(Main.MenuItem255), mapping)
         f.CBORPTCODE.Text = "MBR100"
         f.TXTFPOS.Text = "4"
@@ -75,11 +81,23 @@ Public Class AdminTests
         Assert.Equal(1, Rows("select * from EFASS_ROWMAJOR where RPTCODE = 'MBR410' and ROWID = '40' and SEQNO = 4").Count)
         f.Button2.PerformClick()
         Assert.Equal(0, Rows("select * from EFASS_ROWMAJOR where RPTCODE = 'MBR410' and ROWID = '40'").Count)
+        ' Rows whose EDITABLE and STATUS are null show as not editable.
+        Dim mappings As DataTable = CType(f.DataGrid1.DataSource, DataTable)
+        f.DataGrid1.CurrentCell = New DataGridCell(mappings.Rows.IndexOf(mappings.Select("DESCRIPTION = 'NULLS'")(0)), 0)
+        Assert.Equal("NULLS", f.TXTDESC.Text)
+        Assert.False(f.CHKEDITABLE.Checked)
+        Dim layout As DataTable = CType(f.DataGrid2.DataSource, DataTable)
+        f.DataGrid2.CurrentCell = New DataGridCell(layout.Rows.IndexOf(layout.Select("ROWDESC = 'NULL ROW'")(0)), 0)
+        Assert.Equal("NULL ROW", f.TXTROWDESC.Text)
     End Sub
 
     <Fact>
     Public Sub GlMappingAddsThroughTheModifyWindowAndDeletes()
         Dim f As frmMappings = CType(Opened(Main.MenuItem257), frmMappings)
+        ' The report grid gets focus before any report is chosen.
+        f.GetType().GetMethod("dtgRPT_GotFocus", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, New Object() {f.dtgRPT, EventArgs.Empty})
+        Assert.StartsWith("Error pls check the base table if it exist...", Messages.Single())
+        Messages.Clear()
         f.cboname.SelectedItem = "MBR900"
         Assert.Equal(5, CType(f.DataGrid1.DataSource, DataTable).Rows.Count)
         Assert.Equal(3, CType(f.dtgRPT.DataSource, DataTable).Rows.Count)

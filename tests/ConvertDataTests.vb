@@ -67,6 +67,42 @@ Public Class ConvertDataTests
     End Sub
 
     <Fact>
+    Public Sub ValidationRejectsUnknownCodesAndCountsTheDecimalsTyped()
+        execute_noaffected("", "update EFASS_FIELDMAPPINGS set SHOULDVALIDATE = 'Y' where REPORTCODE = 'MBR200' and DESCRIPTION = 'AMOUNT'")
+        Open("MBR200")
+        Assert.True(item_validate("MBR200", "CA", 1))
+        Assert.False(item_validate("MBR200", "XX", 1))
+        Assert.StartsWith("Unexpected data in input string ...", Messages.Last())
+        Assert.True(item_validate("MBR200", "1111.00", 2))
+        Assert.False(item_validate("MBR200", "1111.5", 2))
+    End Sub
+
+    <Fact>
+    Public Sub Type2ConvertSkipsLinesBeforeTheFirstBreakdownAndRunsAgainAfterAFailedConversion()
+        ResetGlobalVariables("MBR200")
+        closefile()
+        File.WriteAllText(Path.Combine(Folder, "CSVUpload", "MBR200.csv"), "CA,5.00" & vbCrLf & "#0001," & vbCrLf & "CA,1111.00" & vbCrLf)
+        ' With no description in the settings the conversion fails and is run again.
+        Dim r As Integer = Enumerable.Range(1, 40000).First(Function(n) Trim(reports_desc(1, n)) = "MBR200")
+        reports_desc(1, r) = "NONE"
+        ConvertToXML("MBR200")
+        reports_desc(1, r) = "MBR200"
+        ConvertToXML("MBR200")
+        Assert.Equal("Report successfully converted.....", Messages.Last())
+        Assert.Matches("(?s)<BRANCH>0001</BRANCH>.*1111\.00", XmlOf("MBR200"))
+        Assert.DoesNotContain("5.00", XmlOf("MBR200"))
+    End Sub
+
+    <Fact>
+    Public Sub Type3ConvertOfAFileWithoutASummaryAsksForNone()
+        ResetGlobalVariables("MBR310")
+        File.WriteAllText(Path.Combine(Folder, "CSVUpload", "MBR310.csv"), "AGRICULTURE,4000.00" & vbCrLf & "MANUFACTURING,2500.00" & vbCrLf)
+        ConvertToXML("MBR310")
+        Assert.Equal("Report successfully converted.....", Messages.Single())
+        Assert.Contains("2500.00", XmlOf("MBR310"))
+    End Sub
+
+    <Fact>
     Public Sub Type3ConvertAsksForTheSummaryAndAddsTheFooter()
         Typed = "6500.00"
         Dim f As CONVERTDATA = Open("MBR310")

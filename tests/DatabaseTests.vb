@@ -17,5 +17,8 @@ Public Class DatabaseTests
         execute_noaffected("", "update EFASS_ROWMAJOR set DEFSIGN = '-' where RPTCODE = 'MBR410' and ROWID = '20'")
         Assert.Equal(-5.0, getSignedValue("MBR410", "20", 5))
         Assert.Equal(-5.0, getSignedValue("MBR410", "10", -5))
+        ' A row whose sign is null makes the amount positive.
+        execute_noaffected("", "update EFASS_ROWMAJOR set DEFSIGN = NULL where RPTCODE = 'MBR410' and ROWID = '30'")
+        Assert.Equal(5.0, getSignedValue("MBR410", "30", -5))
     End Sub
 End Class

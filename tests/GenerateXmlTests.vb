@@ -64,11 +64,57 @@ Public Class CoreBankingTests
         Assert.Equal(15000D, getAmount(GetSelectionCrit("DOMICILIARY", "")))
         Assert.Equal(1475000D, getAmount(GetSelectionCrit("FIRSTSUFFIX", "")))
         Assert.Equal(1510000D, getAmount(GetSelectionCrit("ADEBAYO", "")))
+        ' A one-character last value, and an exclusion of two ranges.
+        execute_noaffected("", "insert into efass_USPARAM values ('PAIR', 'IBC 000101,9.', ''), ('NOTFIRST', 'XSX 001,001,003,009.', '')")
+        Assert.Equal(1510000D, getAmount(GetSelectionCrit("PAIR", "")))
+        Assert.Equal(15000D, getAmount(GetSelectionCrit("NOTFIRST", "")))
     End Sub
 
     <Fact>
     Public Sub UnknownSelectionCodeGivesNoQuery()
         Assert.Equal("", GetSelectionCrit("NOSUCHCODE", ""))
+        Assert.Equal("", GetSelectionCritList("NOSUCHCODE", ""))
+        Assert.Equal("", GetSelectionCritListDesc("NOSUCHCODE", ""))
+    End Sub
+
+    <Fact>
+    Public Sub ConfigRowsFillTheirOwnColumns()
+        execute_noaffected("", "insert into EFASS_CONFIG (SEQ_NO, RPTCODE, RPTTYPE, SIGNCOMP, CBNCODE, RPT, FLD0, FLD7) values " &
+            "(1, NULL, 'S2', '+', '0', 'TEST', NULL, 'select 5'), (2, 'NOSUCHCODE', 'T', '+', '0', 'TEST', NULL, NULL), " &
+            "(3, 'CURRENT', 'FN', '+', '0', 'TEST', 'CURRENT', NULL), (1, NULL, 'V', '+', '0', 'TEST400', '5', NULL), " &
+            "(1, '7', 'V', '+', '0', 'TEST1600', NULL, NULL)")
+        PopulateConfigTable("TEST", "kaplink")
+        PopulateConfigTable400("TEST400", "kaplink")
+        PopulateConfigTable1600("TEST1600", "kaplink")
+        Dim amounts As DataTable = filldataset(global_cnn_str, "select RPT, RPTTYPE, RPTAMT, AMT0, AMT7 from EFASS_CONFIG where RPT like 'TEST%' order by RPT, SEQ_NO", "t").Tables(0)
+        Assert.Equal("TEST S2 0 0 5|TEST T 0 0 0|TEST FN -400000 -400000 0|TEST1600 V 7 0 0|TEST400 V 0 5 0",
+                     String.Join("|", amounts.Rows.Cast(Of DataRow).Select(Function(row) String.Join(" ", row.ItemArray))))
+        Assert.Empty(Messages)
+    End Sub
+
+    <Fact>
+    Public Sub ReportRoutinesShowTheirFailures()
+        Populate34x("NOSUCHTABLE", "kaplink", 3)
+        Populate100x("NOSUCHTABLE", "kaplink", 3)
+        Populate3x1("NOSUCHTABLE", "kaplink", 3)
+        Populate36x("NOSUCHTABLE", "kaplink", 3)
+        RecalculateTotals("NOSUCHTABLE")
+        PopulateMBR700()
+        populateMBR710(3)
+        Assert.Equal(7, Messages.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Mbr710RatesAreZeroWhenTheAverageBalanceIsZero()
+        execute_noaffected("", "create table MBR700 (ITEM_CODE TEXT, AVERAGE_OPENING_AND_CLOSING_BALANCE DOUBLE, INTEREST_PAID_PAYABLE_DURING_MONTHS DOUBLE)")
+        execute_noaffected("", "insert into MBR700 values ('70400', 0, 0)")
+        execute_noaffected("", "create table MBR710 (SL_NO TEXT, NAIRA DOUBLE, [PERCENT] DOUBLE)")
+        For n As Integer = 1 To 10
+            execute_noaffected("", "insert into MBR710 values ('" & n & "', 0, 99)")
+        Next
+        populateMBR710(3)
+        Assert.Empty(Messages)
+        Assert.Equal(0, filldataset(global_cnn_str, "select * from MBR710 where [PERCENT] <> 0 and SL_NO in ('5', '6', '7', '8', '9', '10')", "t").Tables(0).Rows.Count)
     End Sub
 
     <Fact>
@@ -87,5 +133,21 @@ Public Class LoadDataTests
         MarkRecords("*", lines)
         Dim marked As DataTable = filldataset(global_cnn_str, "select ID, LINE from efass_financials order by ID", "t").Tables(0)
         Assert.Equal("1001=|2001=L20|2002=L21", String.Join("|", marked.Rows.Cast(Of DataRow).Select(Function(r) r("ID") & "=" & r("LINE").ToString())))
+    End Sub
+
+    <Fact>
+    Public Sub LoadersSkipBlankAndShortLines()
+        Dim params As String = Path.Combine(Folder, "USPARAM.txt")
+        File.WriteAllLines(params, New String() {"CUR  T          Current accounts", "        I05 CA.", "", "SAV  T          Savings accounts", "        I05 SA."})
+        loadUSParam(params)
+        Assert.Equal("CUR I05 CA.|SAV I05 SA.", String.Join("|", filldataset(global_cnn_str, "select USPARAM, CRITERIA from efass_USPARAM order by USPARAM", "t").Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString().Trim() & " " & r(1).ToString().Trim())))
+        Dim ledger As String = Path.Combine(Folder, "GLPL.txt")
+        File.WriteAllLines(ledger, New String() {"1001  CASH IN VAULT, A LINE WITH NO AMOUNT", "1002  CASH IN ATM".PadRight(102) & "1234.5".PadLeft(20)})
+        loadGlobusData(ledger, "GL", True)
+        Assert.Equal("GL1002 1234.5", String.Join("|", filldataset(global_cnn_str, "select LEDGERCODE, AMT from efass_financials", "t").Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString().Trim() & " " & r(1).ToString())))
+        File.WriteAllLines(ledger, New String() {"1*A*B*1001*CASH*T*x*x*x*x*x*500", "", "2*A*B*1002*ATM*T*x*x*x*x*x*250"})
+        loadGlobusData("*", ledger, True, TypeOfData.GLPL)
+        Assert.Equal(750.0, filldataset(global_cnn_str, "select sum(AMT) from efass_financials", "t").Tables(0).Rows(0)(0))
+        Assert.Empty(Messages)
     End Sub
 End Class
