@@ -142,7 +142,7 @@ Public Class LoadDataTests
         loadUSParam(params)
         Assert.Equal("CUR I05 CA.|SAV I05 SA.", String.Join("|", filldataset(global_cnn_str, "select USPARAM, CRITERIA from efass_USPARAM order by USPARAM", "t").Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString().Trim() & " " & r(1).ToString().Trim())))
         Dim ledger As String = Path.Combine(Folder, "GLPL.txt")
-        File.WriteAllLines(ledger, New String() {"1001  CASH IN VAULT, A LINE WITH NO AMOUNT", "1002  CASH IN ATM".PadRight(102) & "1234.5".PadLeft(20)})
+        File.WriteAllLines(ledger, New String() {"1001  CASH IN VAULT, A LINE THAT STOPS BEFORE ITS AMOUNT FIELD", "1002  CASH IN ATM".PadRight(102) & "1234.5".PadLeft(20)})
         loadGlobusData(ledger, "GL", True)
         Assert.Equal("GL1002 1234.5", String.Join("|", filldataset(global_cnn_str, "select LEDGERCODE, AMT from efass_financials", "t").Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString().Trim() & " " & r(1).ToString())))
         File.WriteAllLines(ledger, New String() {"1*A*B*1001*CASH*T*x*x*x*x*x*500", "", "2*A*B*1002*ATM*T*x*x*x*x*x*250"})
