@@ -285,15 +285,13 @@ Partial Module utility
                                                 myResults = myResults & myStr & " , "
                                             End While
                                             MsgBox("Unexpected data in input string ..." & vbCrLf & " Expecting : " & myResults)
-                                            cn.Close()
-                                            Exit Function
                                         End If
                                     Catch
                                         MsgBox("Unexpected data in input string ...")
-                                        cn.Close()
-                                        Exit Function
                                     End Try
                                     cn.Close()
+                                    ' A code that is not in the table is rejected.
+                                    If no_aff = 0 Then Exit Function
                                 Else
                                     'no table and field to validate,just check datatypes here...
                                     If FIELDMAPPINGS_DATATYPE(i).Trim = "C" Or FIELDMAPPINGS_DATATYPE(i).Trim = "D" Or FIELDMAPPINGS_DATATYPE(i).Trim = "N" Then
