@@ -14,7 +14,7 @@ Public Class FRM_EFASS_MAIN
 
     End Sub
 
-    Private Sub Form2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FRM_EFASS_MAIN_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         lblas_at.Text = AS_AT
         ' For example, code "12" and name "Bank A" display as "12 - Bank A".
@@ -127,13 +127,11 @@ Public Class FRM_EFASS_MAIN
     Private Sub ToolBar1_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick
 
 
-        Dim XYZ As String
-        XYZ = e.Button.Text
         ' The cases must match each ToolBarButton's Text exactly, as set in the designer. Renaming
         ' a button's Text makes its click do nothing, since unmatched text falls through the
         ' Select. The Mappings, Generalvalidation and Reportadmin buttons are hidden in the
         ' designer, so their cases run only if those buttons are made visible.
-        Select Case XYZ
+        Select Case e.Button.Text
             ' To add New Mappings
             Case "Mappings"
                 'Instantiate the new document object.

@@ -107,7 +107,7 @@ Module Intercontinental
     End Function
     Function saveAsCSV(ByVal rpt As String, ByVal datatable2 As DataTable)
         Try
-            Dim itemvalue, cbn_old_cd, itemdesc, trs_bal As String
+            Dim itemvalue, cbn_old_cd, itemdesc, rptcode_fld As String
             Dim x As Integer
             Dim dbl_amt As Double
             If M_RPTSET_RPT_TYPE = "Type1" Or M_RPTSET_RPT_TYPE = "Type2" Or M_RPTSET_RPT_TYPE = "Type3" Then
@@ -152,8 +152,8 @@ Module Intercontinental
                     End Try
                     retval = ""
                     itemdesc = ""
-                    trs_bal = GetRptCodeField(rpt)
-                    cbn_old_cd = datatable2.Rows(i)(trs_bal)
+                    rptcode_fld = GetRptCodeField(rpt)
+                    cbn_old_cd = datatable2.Rows(i)(rptcode_fld)
                     For j = 1 To (M_RPTSET_NOOFDETAILS - 1)
                         If Not IsDBNull(datatable2.Rows(i)(j - 1)) Then
                             itemdesc = datatable2.Rows(i)(j - 1)
@@ -344,31 +344,31 @@ Module Intercontinental
                     Dim dtlcntr As Integer
                     'Load the parameters .. fixed
                     Dim i As Integer
-                    Dim proch_flu, proch_half, proch_non As String
+                    Dim str_rpt_id, str_rpt_hdr, str_rpt_dtl As String
                     Dim strval, delimstr, currline, outputstr, input_cntl1 As String
 
                     ix_counter = 0
-                    proch_flu = rpt.Trim & ",0"
-                    proch_half = rpt.Trim & ",1"
-                    proch_non = rpt.Trim & ",2"
+                    str_rpt_id = rpt.Trim & ",0"
+                    str_rpt_hdr = rpt.Trim & ",1"
+                    str_rpt_dtl = rpt.Trim & ",2"
                     str_rpt_tbl = rpt.Trim & ",3"
                     For i = 1 To 40000
                         If Not reports_parm(1, i) = "" Then
-                            If reports_parm(1, i).Trim = proch_flu.Trim Then
-                                proch_flu = reports_parm(2, i).Trim
+                            If reports_parm(1, i).Trim = str_rpt_id.Trim Then
+                                str_rpt_id = reports_parm(2, i).Trim
                             End If
-                            If reports_parm(1, i).Trim = proch_half.Trim Then
-                                proch_half = reports_parm(2, i)
+                            If reports_parm(1, i).Trim = str_rpt_hdr.Trim Then
+                                str_rpt_hdr = reports_parm(2, i)
                             End If
-                            If reports_parm(1, i).Trim = proch_non.Trim Then
-                                proch_non = reports_parm(2, i)
+                            If reports_parm(1, i).Trim = str_rpt_dtl.Trim Then
+                                str_rpt_dtl = reports_parm(2, i)
                             End If
                             If reports_parm(1, i).Trim = str_rpt_tbl.Trim Then
                                 str_rpt_tbl = reports_parm(2, i)
                             End If
                         End If
                     Next i
-                    strtemp1 = proch_half.Substring(0, 1)
+                    strtemp1 = str_rpt_hdr.Substring(0, 1)
 
                     ' Now open the file csvfile and transfer to the xmloutput file
                     CSVFILE = DataSubdirectory() & "\CSVUpload\" & rpt.Trim & ".csv"
@@ -396,15 +396,15 @@ Module Intercontinental
                     XmlWriter.IndentChar = " "c
                     XmlWriter.WriteRaw(LINE1)
                     XmlWriter.WriteRaw(vbCrLf)
-                    XmlWriter.WriteRaw(line2.Replace("XXXXXXXXXX", proch_flu))
+                    XmlWriter.WriteRaw(line2.Replace("XXXXXXXXXX", str_rpt_id))
                     XmlWriter.WriteRaw(vbCrLf)
-                    proch_half = proch_half.Substring(1, proch_half.Length - 1)
-                    proch_half = proch_half.Substring(0, proch_half.Length - 1)
+                    str_rpt_hdr = str_rpt_hdr.Substring(1, str_rpt_hdr.Length - 1)
+                    str_rpt_hdr = str_rpt_hdr.Substring(0, str_rpt_hdr.Length - 1)
                     strtemp1 = "" : strtemp2 = ""
                     XmlWriter.WriteRaw("<HEADER>")
                     XmlWriter.WriteRaw(vbCrLf) ' always supply the vbcrlf char when writing large text
-                    For i = 0 To proch_half.Length - 1
-                        strtemp1 = proch_half.Substring(i, 1)
+                    For i = 0 To str_rpt_hdr.Length - 1
+                        strtemp1 = str_rpt_hdr.Substring(i, 1)
                         If Not strtemp1 = "," Then
                             strtemp2 = strtemp2 & strtemp1
                         Else
@@ -458,14 +458,14 @@ Module Intercontinental
                     XmlWriter.WriteRaw("<BODY>")
                     XmlWriter.WriteRaw(vbCrLf) ' always supply the vbcrlf char when writing large text
                     'process the detail line 
-                    strtemp1 = proch_non.Substring(0, 1)
+                    strtemp1 = str_rpt_dtl.Substring(0, 1)
                     If strtemp1 = "#" Then
                         'there is the presence of a tablename to process
                         dtl_parms = True
                         Try
-                            strtemp2 = proch_non.Substring(1, proch_non.IndexOf("("c) - 1)
+                            strtemp2 = str_rpt_dtl.Substring(1, str_rpt_dtl.IndexOf("("c) - 1)
                             tbp_strptr = strtemp2
-                            proch_non = proch_non.Substring(proch_non.IndexOf("("c) + 1, proch_non.Length - proch_non.IndexOf("("c) - 2)
+                            str_rpt_dtl = str_rpt_dtl.Substring(str_rpt_dtl.IndexOf("("c) + 1, str_rpt_dtl.Length - str_rpt_dtl.IndexOf("("c) - 2)
 
                         Catch
                             MsgBox("Missing control string in structured repitition structure...")
@@ -483,8 +483,8 @@ Module Intercontinental
                     strtemp1 = ""
                     Dim strTemp As String
                     strTemp = ""
-                    For ctr = 0 To proch_non.Length - 1
-                        strTemp = proch_non.Substring(ctr, 1)
+                    For ctr = 0 To str_rpt_dtl.Length - 1
+                        strTemp = str_rpt_dtl.Substring(ctr, 1)
                         If Not strTemp.Trim = "(" And Not strTemp.Trim = "," Then
                             strtemp1 = strtemp1 & strTemp
                         Else
@@ -691,36 +691,36 @@ end_of_report:
                     ix_counter = 0
                     Dim header_exist As Boolean = False
                     Dim i As Integer
-                    Dim proch_flu, proch_half, proch_non As String
+                    Dim str_rpt_id, str_rpt_hdr, str_rpt_dtl As String
                     Dim strval, delimstr, currline, outputstr, input_cntl1 As String
-                    proch_flu = rpt.Trim & ",0"
-                    proch_half = rpt.Trim & ",1"
-                    proch_non = rpt.Trim & ",2"
+                    str_rpt_id = rpt.Trim & ",0"
+                    str_rpt_hdr = rpt.Trim & ",1"
+                    str_rpt_dtl = rpt.Trim & ",2"
                     str_rpt_tbl = rpt.Trim & ",3"
                     For i = 1 To 40000
                         If Not reports_parm(1, i) = "" Then
-                            If reports_parm(1, i).Trim = proch_flu.Trim Then
-                                proch_flu = reports_parm(2, i).Trim
+                            If reports_parm(1, i).Trim = str_rpt_id.Trim Then
+                                str_rpt_id = reports_parm(2, i).Trim
                             End If
-                            If reports_parm(1, i).Trim = proch_half.Trim Then
-                                proch_half = reports_parm(2, i)
+                            If reports_parm(1, i).Trim = str_rpt_hdr.Trim Then
+                                str_rpt_hdr = reports_parm(2, i)
                             End If
-                            If reports_parm(1, i).Trim = proch_non.Trim Then
-                                proch_non = reports_parm(2, i)
+                            If reports_parm(1, i).Trim = str_rpt_dtl.Trim Then
+                                str_rpt_dtl = reports_parm(2, i)
                             End If
                             If reports_parm(1, i).Trim = str_rpt_tbl.Trim Then
                                 str_rpt_tbl = reports_parm(2, i)
                             End If
                         End If
                     Next
-                    strtemp1 = proch_half.Substring(0, 1)
+                    strtemp1 = str_rpt_hdr.Substring(0, 1)
                     If strtemp1 = "#" Then
                         'there is the presence of a tablename to process
                         dtl_parms = True
                         Try
-                            strtemp2 = proch_half.Substring(1, proch_half.IndexOf("("c) - 1)
+                            strtemp2 = str_rpt_hdr.Substring(1, str_rpt_hdr.IndexOf("("c) - 1)
                             input_cntl1 = strtemp2
-                            proch_half = proch_half.Substring(proch_half.IndexOf("("c), proch_half.Length - proch_half.IndexOf("("c))
+                            str_rpt_hdr = str_rpt_hdr.Substring(str_rpt_hdr.IndexOf("("c), str_rpt_hdr.Length - str_rpt_hdr.IndexOf("("c))
                         Catch
                             MsgBox("Missing control string in structured repitition structure...")
                         End Try
@@ -742,13 +742,13 @@ end_of_report:
                     XmlWriter.IndentChar = " "c
                     XmlWriter.WriteRaw(LINE1)
                     XmlWriter.WriteRaw(vbCrLf) ' always supply the vbcrlf char when writing large text
-                    XmlWriter.WriteRaw(line2.Replace("XXXXXXXXXX", proch_flu))
+                    XmlWriter.WriteRaw(line2.Replace("XXXXXXXXXX", str_rpt_id))
                     XmlWriter.WriteRaw(vbCrLf) ' always supply the vbcrlf char when writing large text
-                    proch_half = proch_half.Substring(1, proch_half.Length - 1)
-                    proch_half = proch_half.Substring(0, proch_half.Length - 1)
+                    str_rpt_hdr = str_rpt_hdr.Substring(1, str_rpt_hdr.Length - 1)
+                    str_rpt_hdr = str_rpt_hdr.Substring(0, str_rpt_hdr.Length - 1)
                     strtemp1 = "" : strtemp2 = ""
-                    Dim li_means As Integer
-                    li_means = 1
+                    Dim li_hdr_param As Integer
+                    li_hdr_param = 1
                     'always start from the top of the file
                     FileOpen(2, strt2_tb, OpenMode.Input)
 
@@ -781,14 +781,14 @@ end_of_report:
                                     If delimcounter = 6 Then p6 = str.Substring(pos1 + 1, pos - pos1 - 1) : pos1 = pos
                                 End If
                             Next
-                            li_means = 1
+                            li_hdr_param = 1
                             XmlWriter.WriteRaw("<" & input_cntl1 & ">")
                             XmlWriter.WriteRaw(vbCrLf) ' always supply the vbcrlf char when writing large text
                             XmlWriter.WriteRaw("<HEADER>")
                             XmlWriter.WriteRaw(vbCrLf) ' always supply the vbcrlf char when writing large text
 
-                            For i = 0 To proch_half.Length - 1
-                                strtemp1 = proch_half.Substring(i, 1)
+                            For i = 0 To str_rpt_hdr.Length - 1
+                                strtemp1 = str_rpt_hdr.Substring(i, 1)
                                 If Not strtemp1 = "," Then
                                     strtemp2 = strtemp2 & strtemp1
                                 Else
@@ -824,14 +824,14 @@ end_of_report:
                                         Case "AS_AT", "FOR_THE_PERIOD_ENDED", "FOR_THE_MONTH_OF", "FOR_THE_MONTH_ENDED", "FOR_THE_MONTH_ENDING", "FOR_MONTH_ENDED"
                                             XmlWriter.WriteRaw(AS_AT)
                                         Case Else
-                                            delimcounter = li_means
+                                            delimcounter = li_hdr_param
                                             If delimcounter = 1 Then XmlWriter.WriteRaw(p1)
                                             If delimcounter = 2 Then XmlWriter.WriteRaw(p2)
                                             If delimcounter = 3 Then XmlWriter.WriteRaw(p3)
                                             If delimcounter = 4 Then XmlWriter.WriteRaw(p4)
                                             If delimcounter = 5 Then XmlWriter.WriteRaw(p5)
                                             If delimcounter = 6 Then XmlWriter.WriteRaw(p6)
-                                            li_means = li_means + 1
+                                            li_hdr_param = li_hdr_param + 1
                                     End Select
                                     XmlWriter.WriteRaw("</" & strtemp2 & ">")
                                     XmlWriter.WriteRaw(vbCrLf) ' always supply the vbcrlf char when writing large text
@@ -858,8 +858,8 @@ end_of_report:
                                 li_counter = 1
                                 strtemp1 = ""
                                 currline = ""
-                                For i = 0 To proch_non.Length - 1
-                                    currline = proch_non.Substring(i, 1)
+                                For i = 0 To str_rpt_dtl.Length - 1
+                                    currline = str_rpt_dtl.Substring(i, 1)
                                     If Not currline.Trim = "(" And Not currline.Trim = "," Then
                                         strtemp1 = strtemp1 & currline
                                     Else
@@ -1018,29 +1018,29 @@ end_of_report2:
                     'Load the parameters .. fixed
                     ix_counter = 0
                     Dim i As Integer
-                    Dim proch_flu, proch_half, proch_non As String
+                    Dim str_rpt_id, str_rpt_hdr, str_rpt_dtl As String
                     Dim strval, delimstr, currline, outputstr, input_cntl1 As String
-                    proch_flu = rpt.Trim & ",0"
-                    proch_half = rpt.Trim & ",1"
-                    proch_non = rpt.Trim & ",2"
+                    str_rpt_id = rpt.Trim & ",0"
+                    str_rpt_hdr = rpt.Trim & ",1"
+                    str_rpt_dtl = rpt.Trim & ",2"
                     str_rpt_tbl = rpt.Trim & ",3"
                     For i = 1 To 40000
                         If Not reports_parm(1, i) = "" Then
-                            If reports_parm(1, i).Trim = proch_flu.Trim Then
-                                proch_flu = reports_parm(2, i).Trim
+                            If reports_parm(1, i).Trim = str_rpt_id.Trim Then
+                                str_rpt_id = reports_parm(2, i).Trim
                             End If
-                            If reports_parm(1, i).Trim = proch_half.Trim Then
-                                proch_half = reports_parm(2, i)
+                            If reports_parm(1, i).Trim = str_rpt_hdr.Trim Then
+                                str_rpt_hdr = reports_parm(2, i)
                             End If
-                            If reports_parm(1, i).Trim = proch_non.Trim Then
-                                proch_non = reports_parm(2, i)
+                            If reports_parm(1, i).Trim = str_rpt_dtl.Trim Then
+                                str_rpt_dtl = reports_parm(2, i)
                             End If
                             If reports_parm(1, i).Trim = str_rpt_tbl.Trim Then
                                 str_rpt_tbl = reports_parm(2, i)
                             End If
                         End If
                     Next
-                    strtemp1 = proch_half.Substring(0, 1)
+                    strtemp1 = str_rpt_hdr.Substring(0, 1)
                     ' Now open the file csvfile and transfer to the xmloutput file
                     CSVFILE = DataSubdirectory() & "\CSVUpload\" & rpt.Trim & ".csv"
 
@@ -1063,15 +1063,15 @@ end_of_report2:
                     XmlWriter.IndentChar = " "c
                     XmlWriter.WriteRaw(LINE1)
                     XmlWriter.WriteRaw(vbCrLf) ' always supply the vbcrlf char when writing large text
-                    XmlWriter.WriteRaw(line2.Replace("XXXXXXXXXX", proch_flu))
+                    XmlWriter.WriteRaw(line2.Replace("XXXXXXXXXX", str_rpt_id))
                     XmlWriter.WriteRaw(vbCrLf) ' always supply the vbcrlf char when writing large text
-                    proch_half = proch_half.Substring(1, proch_half.Length - 1)
-                    proch_half = proch_half.Substring(0, proch_half.Length - 1)
+                    str_rpt_hdr = str_rpt_hdr.Substring(1, str_rpt_hdr.Length - 1)
+                    str_rpt_hdr = str_rpt_hdr.Substring(0, str_rpt_hdr.Length - 1)
                     strtemp1 = "" : strtemp2 = ""
                     XmlWriter.WriteRaw("<HEADER>")
                     XmlWriter.WriteRaw(vbCrLf) ' always supply the vbcrlf char when writing large text
-                    For i = 0 To proch_half.Length - 1
-                        strtemp1 = proch_half.Substring(i, 1)
+                    For i = 0 To str_rpt_hdr.Length - 1
+                        strtemp1 = str_rpt_hdr.Substring(i, 1)
                         If Not strtemp1 = "," Then
                             strtemp2 = strtemp2 & strtemp1
                         Else
@@ -1132,8 +1132,8 @@ end_of_report2:
                     li_counter = 1
                     strtemp1 = ""
                     currline = ""
-                    For ctr = 0 To proch_non.Length - 1
-                        currline = proch_non.Substring(ctr, 1)
+                    For ctr = 0 To str_rpt_dtl.Length - 1
+                        currline = str_rpt_dtl.Substring(ctr, 1)
                         If Not currline.Trim = "(" And Not currline.Trim = "," Then
                             strtemp1 = strtemp1 & currline
                         Else
@@ -1295,7 +1295,7 @@ end_of_report2:
                                 strtemp2 = strtemp2.Replace("(", "")
                                 strtemp2 = strtemp2.Replace("?", "")
                                 XmlWriter.WriteRaw("<" & strtemp2.Trim.Replace("?", " ") & ">")
-                                sum_value = InputBox("Please supply the value of " & strtemp2, proch_flu, "", -1, -1)
+                                sum_value = InputBox("Please supply the value of " & strtemp2, str_rpt_id, "", -1, -1)
                                 XmlWriter.WriteRaw(sum_value)
                                 XmlWriter.WriteRaw("</" & strtemp2.Trim.Replace("?", " ") & ">")
                                 XmlWriter.WriteRaw(vbCrLf) ' always supply the vbcrlf char when writing large text
@@ -1378,29 +1378,29 @@ end_of_report3:
                     'Load the parameters .. fixed
                     ix_counter = 0
                     Dim i As Integer
-                    Dim proch_flu, proch_half, proch_non As String
+                    Dim str_rpt_id, str_rpt_hdr, str_rpt_dtl As String
                     Dim strval, delimstr, currline, outputstr, input_cntl1 As String
-                    proch_flu = rpt.Trim & ",0"
-                    proch_half = rpt.Trim & ",1"
-                    proch_non = rpt.Trim & ",2"
+                    str_rpt_id = rpt.Trim & ",0"
+                    str_rpt_hdr = rpt.Trim & ",1"
+                    str_rpt_dtl = rpt.Trim & ",2"
                     str_rpt_tbl = rpt.Trim & ",3"
                     For i = 1 To 40000
                         If Not reports_parm(1, i) = "" Then
-                            If reports_parm(1, i).Trim = proch_flu.Trim Then
-                                proch_flu = reports_parm(2, i).Trim
+                            If reports_parm(1, i).Trim = str_rpt_id.Trim Then
+                                str_rpt_id = reports_parm(2, i).Trim
                             End If
-                            If reports_parm(1, i).Trim = proch_half.Trim Then
-                                proch_half = reports_parm(2, i)
+                            If reports_parm(1, i).Trim = str_rpt_hdr.Trim Then
+                                str_rpt_hdr = reports_parm(2, i)
                             End If
-                            If reports_parm(1, i).Trim = proch_non.Trim Then
-                                proch_non = reports_parm(2, i)
+                            If reports_parm(1, i).Trim = str_rpt_dtl.Trim Then
+                                str_rpt_dtl = reports_parm(2, i)
                             End If
                             If reports_parm(1, i).Trim = str_rpt_tbl.Trim Then
                                 str_rpt_tbl = reports_parm(2, i)
                             End If
                         End If
                     Next
-                    strtemp1 = proch_half.Substring(0, 1)
+                    strtemp1 = str_rpt_hdr.Substring(0, 1)
                     ' Now open the file csvfile and transfer to the xmloutput file
                     CSVFILE = DataSubdirectory() & "\CSVUpload\" & rpt.Trim & ".csv"
                     strt = DataSubdirectory() & "\XMLOutput\" & AS_AT & "\" & rpt.Trim & ".xml"
@@ -1422,15 +1422,15 @@ end_of_report3:
                     XmlWriter.IndentChar = " "c
                     XmlWriter.WriteRaw(LINE1)
                     XmlWriter.WriteRaw(vbCrLf) ' always supply the vbcrlf char when writing large text
-                    XmlWriter.WriteRaw(line2.Replace("XXXXXXXXXX", proch_flu))
+                    XmlWriter.WriteRaw(line2.Replace("XXXXXXXXXX", str_rpt_id))
                     XmlWriter.WriteRaw(vbCrLf) ' always supply the vbcrlf char when writing large text
-                    proch_half = proch_half.Substring(1, proch_half.Length - 1)
-                    proch_half = proch_half.Substring(0, proch_half.Length - 1)
+                    str_rpt_hdr = str_rpt_hdr.Substring(1, str_rpt_hdr.Length - 1)
+                    str_rpt_hdr = str_rpt_hdr.Substring(0, str_rpt_hdr.Length - 1)
                     strtemp1 = "" : strtemp2 = ""
                     XmlWriter.WriteRaw("<HEADER>")
                     XmlWriter.WriteRaw(vbCrLf) ' always supply the vbcrlf char when writing large text
-                    For i = 0 To proch_half.Length - 1
-                        strtemp1 = proch_half.Substring(i, 1)
+                    For i = 0 To str_rpt_hdr.Length - 1
+                        strtemp1 = str_rpt_hdr.Substring(i, 1)
                         If Not strtemp1 = "," Then
                             strtemp2 = strtemp2 & strtemp1
                         Else
@@ -1493,8 +1493,8 @@ end_of_report3:
                     Dim li_counter_disp As Integer
                     Dim strTemp As String
                     strTemp = ""
-                    For ctr = 0 To proch_non.Length - 1
-                        strTemp = proch_non.Substring(ctr, 1)
+                    For ctr = 0 To str_rpt_dtl.Length - 1
+                        strTemp = str_rpt_dtl.Substring(ctr, 1)
                         If Not strTemp.Trim = "(" And Not strTemp.Trim = "," Then
                             strtemp1 = strtemp1 & strTemp
                         Else

@@ -521,7 +521,7 @@ Partial Module utility
             Dim amtRnd As Integer = 1
             ' amtRnd is 10 to the power numberOfZeroes. For example, 3 gives 1000, and 0 gives 1,
             ' which means no scaling.
-            For flg2 As Integer = 1 To numberOfZeroes
+            For zeroIndex As Integer = 1 To numberOfZeroes
                 amtRnd *= 10
             Next
             Dim crit As String

@@ -4,12 +4,10 @@ Partial Module utility
 
 
     Function Populate100x(ByVal rpt As String, ByVal glib As String, ByVal numberOfZeroes As Integer)
-        Dim dabNodSuffix As Integer
+        Dim zeroIndex As Integer
 
 
-        Dim nod As Double
         Dim divisor As Integer = 1
-        Dim numZeroes As Integer = numberOfZeroes
         Dim strSql As String
         Dim result As Object
         Dim tmpstr As String
@@ -18,7 +16,7 @@ Partial Module utility
         Dim mbrs As String = convertDBRtoMBR(rpt)
         ' numberOfZeroes 3 gives divisor 1000. Zero or a negative count leaves divisor at 1, so
         ' amounts are not scaled.
-        For dabNodSuffix = 1 To numZeroes
+        For zeroIndex = 1 To numberOfZeroes
             divisor *= 10
         Next
         Try
