@@ -302,16 +302,11 @@ Partial Module utility
                                 signed_amt = Convert.ToDouble(amt) * -1
                             End If
 
-                            If Val(read_cmd("CBNCODE")) = 0 Then
-                                signed_amt = signed_amt
-                            Else
+                            If Val(read_cmd("CBNCODE")) <> 0 Then
                                 cbs_branch = Convert.ToInt64(read_cmd("CBNCODE"))
                                 Select Case cbs_branch
                                     Case 96710 To 96750
                                         signed_amt = Math.Round(signed_amt, 2)
-
-                                    Case Else
-                                        signed_amt = signed_amt
                                 End Select
                             End If
 

@@ -143,7 +143,6 @@ Partial Module utility
                                 End If
                                 cmdSelect = Nothing
 
-                                value = value
                                 ' The value is appended as text. A DBNull left here would print as
                                 ' an empty string and give "COLUMN = ,", so the 0 substitution
                                 ' above must come first.
@@ -320,7 +319,6 @@ Partial Module utility
                                 If Convert.IsDBNull(value) Then
                                     value = 0
                                 End If
-                                value = value
                                 cmdSelect = Nothing
 
                                 param += value.ToString + ","
@@ -358,7 +356,6 @@ Partial Module utility
                                 If Convert.IsDBNull(value) Then
                                     value = 0
                                 End If
-                                value = value
                                 cmdSelect = Nothing
 
                                 param += value.ToString + ","
@@ -395,7 +392,6 @@ Partial Module utility
 
                                 If Convert.IsDBNull(value) Then
                                     value = 0
-                                    value = value
                                 End If
                                 cmdSelect = Nothing
 
@@ -450,7 +446,6 @@ Partial Module utility
 
                                 If Convert.IsDBNull(value) Then
                                     value = 0
-                                    value = value
                                 End If
                                 cmdSelect = Nothing
 
@@ -492,7 +487,6 @@ Partial Module utility
                                 End If
                                 cmdSelect = Nothing
 
-                                value = value
                                 param += value.ToString + ","
                                 i = i + 1
                             Loop
@@ -729,7 +723,6 @@ Partial Module utility
                                 End If
                                 cmdSelect = Nothing
 
-                                value = value
                                 param += value.ToString + ","
                                 i = i + 1
                             Loop

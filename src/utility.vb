@@ -103,9 +103,7 @@ Partial Module utility
     Public Function execute_noaffected(ByVal connectstr As String, ByVal strtoexecute As String) As Long
         Dim mycn As OleDbConnection
         Dim mycommand As OleDbCommand
-        Dim defaultstr As String
-        defaultstr = global_cnn_str
-        mycn = New OleDbConnection(defaultstr)
+        mycn = New OleDbConnection(global_cnn_str)
         If connectstr <> "" Then mycn.ConnectionString = connectstr
         mycommand = New OleDbCommand(strtoexecute, mycn)
         Try
@@ -115,7 +113,6 @@ Partial Module utility
             err_msg = ex.Message
         Finally
         End Try
-        execute_noaffected = execute_noaffected
         mycn.Close()
     End Function
 
