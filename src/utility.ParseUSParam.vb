@@ -8,7 +8,7 @@ Partial Module utility
     Public Function parseUSParam(ByVal param As String) As String
 
         Dim retVar As String ' final version of us Param
-        Dim dummyVar As String ' for dummy variable
+        Dim currentChar As String
         ' Slots 1 to 100 are used; a 101st value raises an exception.
         Dim inputParams(100) As String 'array to keep all the range params
 
@@ -30,8 +30,8 @@ Partial Module utility
 
         Do
             commaFlag = False
-            dummyVar = Mid(param, rightEndPos, 1)
-            If dummyVar = "," Then
+            currentChar = Mid(param, rightEndPos, 1)
+            If currentChar = "," Then
                 inputParams(kk) = Trim(Mid(param, leftStartPos, rightEndPos - leftStartPos))
                 kk = kk + 1
                 leftStartPos = rightEndPos + 1

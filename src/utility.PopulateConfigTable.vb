@@ -8,7 +8,7 @@ Partial Module utility
    Public Function PopulateConfigTable(ByVal rpt As String, ByVal glib As String)
       Dim ObjAmt As Object = 0
       Dim DomValue As Double
-      Dim ScCCY As String
+      Dim fldName As String
       Dim I, J As Integer
       Dim SQLCmd As System.Data.OleDb.OleDbCommand
       Dim ODBCCmd As System.Data.Odbc.OdbcCommand
@@ -190,7 +190,7 @@ Partial Module utility
                      ' stores 0.
                      I = 8
                      For J = 0 To I - 1
-                        ScCCY = "FLD" & CStr(J)
+                        fldName = "FLD" & CStr(J)
                         If Convert.IsDBNull(drv.Item("fld" & CStr(J).Trim)) Then
                            fld(J) = "0"
                         Else
@@ -215,11 +215,11 @@ Partial Module utility
 
                      I = 8
                      For J = 0 To I - 1
-                        ScCCY = "FLD" & CStr(J)
+                        fldName = "FLD" & CStr(J)
                         If Convert.IsDBNull(drv.Item("fld" & CStr(J).Trim)) Then
                            fld(J) = "0"
                         Else
-                           selectionStr = GetSelectionCritDOM(drv.Item(ScCCY), drv.Item("RPTTYPE"), glib)
+                           selectionStr = GetSelectionCritDOM(drv.Item(fldName), drv.Item("RPTTYPE"), glib)
 
                            If selectionStr = "" Then
                               fld(J) = "0"
@@ -252,11 +252,11 @@ Partial Module utility
 
                      I = 8
                      For J = 0 To I - 1
-                        ScCCY = "FLD" & CStr(J)
+                        fldName = "FLD" & CStr(J)
                         If Convert.IsDBNull(drv.Item("fld" & CStr(J).Trim)) Then
                            fld(J) = "0"
                         Else
-                           selectionStr = GetSelectionCritDOM(drv.Item(ScCCY), drv.Item("RPTTYPE"), glib)
+                           selectionStr = GetSelectionCritDOM(drv.Item(fldName), drv.Item("RPTTYPE"), glib)
 
                            If selectionStr = "" Then
                               fld(J) = "0"
@@ -283,11 +283,11 @@ Partial Module utility
 
                      I = 8
                      For J = 0 To I - 1
-                        ScCCY = "FLD" & CStr(J)
+                        fldName = "FLD" & CStr(J)
                         If Convert.IsDBNull(drv.Item("fld" & CStr(J).Trim)) Then
                            fld(J) = "0"
                         Else
-                           selectionStr = GetSelectionCritDOMTrans(drv.Item(ScCCY), glib, "satcd = '920' and sapod %interestcurrentmonthrange%")
+                           selectionStr = GetSelectionCritDOMTrans(drv.Item(fldName), glib, "satcd = '920' and sapod %interestcurrentmonthrange%")
 
                            If selectionStr = "" Then
                               fld(J) = "0"
@@ -314,11 +314,11 @@ Partial Module utility
 
                      I = 8
                      For J = 0 To I - 1
-                        ScCCY = "FLD" & CStr(J)
+                        fldName = "FLD" & CStr(J)
                         If Convert.IsDBNull(drv.Item("fld" & CStr(J).Trim)) Then
                            fld(J) = "0"
                         Else
-                           selectionStr = GetSelectionCritDOM(drv.Item(ScCCY), drv.Item("RPTTYPE"), glib)
+                           selectionStr = GetSelectionCritDOM(drv.Item(fldName), drv.Item("RPTTYPE"), glib)
                            If selectionStr = "" Then
                               fld(J) = "0"
                            Else
@@ -345,11 +345,11 @@ Partial Module utility
 
                      I = 8
                      For J = 0 To I - 1
-                        ScCCY = "FLD" & CStr(J)
+                        fldName = "FLD" & CStr(J)
                         If Convert.IsDBNull(drv.Item("fld" & CStr(J).Trim)) Then
                            fld(J) = "0"
                         Else
-                           selectionStr = GetSelectionCritDOM(drv.Item(ScCCY), drv.Item("RPTTYPE"), glib)
+                           selectionStr = GetSelectionCritDOM(drv.Item(fldName), drv.Item("RPTTYPE"), glib)
                            If selectionStr = "" Then
                               fld(J) = "0"
                            Else
@@ -377,10 +377,10 @@ Partial Module utility
 
                      I = 8
                      For J = 0 To I - 1
-                        ScCCY = "FLD" & CStr(J)
+                        fldName = "FLD" & CStr(J)
                         selectionStr = "select scccy, sum((scbal + scsuma)/100)" & _
                         " from  %db%.scpf where (scbal + scsuma) <> 0 and scact " & _
-                        drv.Item(ScCCY) & " GROUP BY scccy"
+                        drv.Item(fldName) & " GROUP BY scccy"
                         If Convert.IsDBNull(drv.Item("fld" & CStr(J).Trim)) Then
                            fld(J) = "0"
                         Else
@@ -433,9 +433,9 @@ Partial Module utility
                   Select Case J
                      Case 1 To 9
                         strSql = fld(J - 1)
-                        ScCCY = "Amt" & (J - 1).ToString.Trim
+                        fldName = "Amt" & (J - 1).ToString.Trim
                      Case Else
-                        ScCCY = "rptAmt"
+                        fldName = "rptAmt"
                   End Select
 
                   ' For these types, strSql and fld already hold computed numbers as text. They
@@ -520,7 +520,7 @@ Partial Module utility
 
                      ' One UPDATE runs per column, keyed by S_N. CBNAMT is rewritten on every
                      ' pass, so it ends up holding the amount of the last column written.
-                     strSql = "update efass_config SET " & ScCCY & " = " & CStr(cnb) & _
+                     strSql = "update efass_config SET " & fldName & " = " & CStr(cnb) & _
                          ", CBNAMT = " & ObjAmt & " where S_N = " & drv.Item("S_N")
                      .CommandText = strSql
                      .ExecuteNonQuery()
