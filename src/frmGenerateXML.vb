@@ -85,16 +85,16 @@ Partial Public Class frmGenerateXML
             MarkRecords("*", DataSubdirectory() & "\inputs\GLLINECONT.20060901.txt")
         End If
 
-        For Each test_something As Object In Me.clbName.CheckedItems
-            mbr_code = convertDBRtoMBR(test_something.ToString)
+        For Each checkedReport As Object In Me.clbName.CheckedItems
+            mbr_code = convertDBRtoMBR(checkedReport.ToString)
             ' When a data source is configured for the return, only spreadsheet sources are
             ' populated. The code-based population below is then skipped for that return.
-            If GetDataSource(test_something.ToString, reporttype, data_source, MBR330Reportlibrary, MBR330Reportfilename, MBR330Reportmember) Then
-                Me.StatusBar1.Text = "Populating file for " & test_something.ToString
+            If GetDataSource(checkedReport.ToString, reporttype, data_source, MBR330Reportlibrary, MBR330Reportfilename, MBR330Reportmember) Then
+                Me.StatusBar1.Text = "Populating file for " & checkedReport.ToString
                 Select Case reporttype
                     Case "EXCEL"
-                        PopulateFromExcel(DataSubdirectory() & "\xls\" & data_source.Trim, test_something.ToString)
-                        processCrossRefBreakdowns(test_something.ToString)
+                        PopulateFromExcel(DataSubdirectory() & "\xls\" & data_source.Trim, checkedReport.ToString)
+                        processCrossRefBreakdowns(checkedReport.ToString)
                     Case Else
                 End Select
             Else
@@ -104,126 +104,126 @@ Partial Public Class frmGenerateXML
                     ' "MBR3400" falls in "MBR340" To "MBR353". The first matching Case wins, so
                     ' keep a range from swallowing a code meant for a later Case.
                     Case "CRMS100" To "CRMS400"
-                        Me.StatusBar1.Text = "Populating config file for " & test_something.ToString
+                        Me.StatusBar1.Text = "Populating config file for " & checkedReport.ToString
                         PopulateCRMSTables(mbr_code, library_name)
                     Case "MBR330"
-                        Me.StatusBar1.Text = "Populating config file for " & test_something.ToString
+                        Me.StatusBar1.Text = "Populating config file for " & checkedReport.ToString
                         PopulateConfigTableGlobus(mbr_code, library_name)
-                        Me.StatusBar1.Text = "Populating the table for " & test_something.ToString
-                        PopulateTable(test_something.ToString)
+                        Me.StatusBar1.Text = "Populating the table for " & checkedReport.ToString
+                        PopulateTable(checkedReport.ToString)
                     Case "MBR331"
-                        Me.StatusBar1.Text = "Populating file for " & test_something.ToString
-                        Populate331(test_something.ToString, library_name)
+                        Me.StatusBar1.Text = "Populating file for " & checkedReport.ToString
+                        Populate331(checkedReport.ToString, library_name)
                     ' These returns get no population step, but LoadFromDB below still runs for
                     ' them.
                     Case "MBR338", "MBR250", "MBR335", "MMBR200"
-                        Me.StatusBar1.Text = "Populating file for " & test_something.ToString
+                        Me.StatusBar1.Text = "Populating file for " & checkedReport.ToString
                     Case "MBR340" To "MBR353", "MBR358" To "MBR360"
-                        Me.StatusBar1.Text = "Populating file for " & test_something.ToString
-                        Populate34x(test_something.ToString, library_name, vRoundUp)
+                        Me.StatusBar1.Text = "Populating file for " & checkedReport.ToString
+                        Populate34x(checkedReport.ToString, library_name, vRoundUp)
                     Case "MBR361" To "MBR368"
-                        Me.StatusBar1.Text = "Populating file for " & test_something.ToString
-                        Populate36x(test_something.ToString, library_name, vRoundUp)
+                        Me.StatusBar1.Text = "Populating file for " & checkedReport.ToString
+                        Populate36x(checkedReport.ToString, library_name, vRoundUp)
                     Case "MBR450"
-                        Me.StatusBar1.Text = "Populating config file for " & test_something.ToString
+                        Me.StatusBar1.Text = "Populating config file for " & checkedReport.ToString
                         PopulateConfigTable450(mbr_code, library_name)
-                        Me.StatusBar1.Text = "Populating the table for " & test_something.ToString
-                        PopulateTable(test_something.ToString)
-                        RoundupConfigEntries(test_something.ToString, vRoundUp)
-                        PopulateTableRounded(test_something.ToString, vRoundUp)
-                        ProcessCrossReference(test_something.ToString)
+                        Me.StatusBar1.Text = "Populating the table for " & checkedReport.ToString
+                        PopulateTable(checkedReport.ToString)
+                        RoundupConfigEntries(checkedReport.ToString, vRoundUp)
+                        PopulateTableRounded(checkedReport.ToString, vRoundUp)
+                        ProcessCrossReference(checkedReport.ToString)
                     Case "MBR700"
-                        Me.StatusBar1.Text = "Populating config file for " & test_something.ToString
+                        Me.StatusBar1.Text = "Populating config file for " & checkedReport.ToString
                         PopulateConfigTable(mbr_code, library_name)
-                        Me.StatusBar1.Text = "Populating the table for " & test_something.ToString
-                        PopulateTable(test_something.ToString)
-                        RoundupConfigEntries(test_something.ToString, vRoundUp)
-                        PopulateTableRounded(test_something.ToString, vRoundUp)
+                        Me.StatusBar1.Text = "Populating the table for " & checkedReport.ToString
+                        PopulateTable(checkedReport.ToString)
+                        RoundupConfigEntries(checkedReport.ToString, vRoundUp)
+                        PopulateTableRounded(checkedReport.ToString, vRoundUp)
                         ' MBR700 also fills MBR710 with the same rounding, and then writes the
                         ' history table.
                         PopulateMBR700()
                         populateMBR710(vRoundUp)
-                        PopulateHistoryTable(test_something.ToString)
+                        PopulateHistoryTable(checkedReport.ToString)
                     Case "MBR710"
-                        Me.StatusBar1.Text = "Populating the table for " & test_something.ToString
+                        Me.StatusBar1.Text = "Populating the table for " & checkedReport.ToString
                         populateMBR710(vRoundUp)
                     Case "MBR800"
-                        Me.StatusBar1.Text = "Populating config file for " & test_something.ToString
+                        Me.StatusBar1.Text = "Populating config file for " & checkedReport.ToString
                         PopulateConfigTable800(mbr_code, library_name)
-                        Me.StatusBar1.Text = "Populating the table for " & test_something.ToString
-                        PopulateTable(test_something.ToString)
-                        RoundupConfigEntries(test_something.ToString, vRoundUp)
-                        PopulateTableRounded(test_something.ToString, vRoundUp)
-                        RecalculateTotals(test_something.ToString)
-                        ProcessCrossReference(test_something.ToString)
+                        Me.StatusBar1.Text = "Populating the table for " & checkedReport.ToString
+                        PopulateTable(checkedReport.ToString)
+                        RoundupConfigEntries(checkedReport.ToString, vRoundUp)
+                        PopulateTableRounded(checkedReport.ToString, vRoundUp)
+                        RecalculateTotals(checkedReport.ToString)
+                        ProcessCrossReference(checkedReport.ToString)
                     Case "MBR1001" To "MBR1002"
-                        Me.StatusBar1.Text = "Populating file for " & test_something.ToString
-                        Populate100x(test_something.ToString, library_name, vRoundUp)
+                        Me.StatusBar1.Text = "Populating file for " & checkedReport.ToString
+                        Populate100x(checkedReport.ToString, library_name, vRoundUp)
                     Case "QBR1200"
-                        Me.StatusBar1.Text = "Populating config file for " & test_something.ToString
+                        Me.StatusBar1.Text = "Populating config file for " & checkedReport.ToString
                         PopulateConfigTable1200(mbr_code, library_name, "")
-                        Me.StatusBar1.Text = "Populating the table for " & test_something.ToString
-                        PopulateTable(test_something.ToString)
-                        RoundupConfigEntries(test_something.ToString, vRoundUp)
-                        PopulateTableRounded(test_something.ToString, vRoundUp)
-                        RecalculateTotals(test_something.ToString)
-                        ProcessCrossReference(test_something.ToString)
+                        Me.StatusBar1.Text = "Populating the table for " & checkedReport.ToString
+                        PopulateTable(checkedReport.ToString)
+                        RoundupConfigEntries(checkedReport.ToString, vRoundUp)
+                        PopulateTableRounded(checkedReport.ToString, vRoundUp)
+                        RecalculateTotals(checkedReport.ToString)
+                        ProcessCrossReference(checkedReport.ToString)
                     Case "QBR1210"
-                        Me.StatusBar1.Text = "Populating config file for " & test_something.ToString
+                        Me.StatusBar1.Text = "Populating config file for " & checkedReport.ToString
                         PopulateConfigTable1210(mbr_code, library_name, vRoundUp)
                     Case "QBR1220"
-                        Me.StatusBar1.Text = "Populating config file for " & test_something.ToString
+                        Me.StatusBar1.Text = "Populating config file for " & checkedReport.ToString
                         PopulateConfigTable1220(mbr_code, library_name, vRoundUp)
                         ' Only the top 50 customers are selected, ranked on TOTAL.
                         GetTopCustomers(mbr_code, "TOTAL", 50, True)
                     Case "QBR1300"
-                        Me.StatusBar1.Text = "Populating config file for " & test_something.ToString
+                        Me.StatusBar1.Text = "Populating config file for " & checkedReport.ToString
                         PopulateTableByBranch1300(mbr_code, library_name, vRoundUp)
                     Case "QBR1310"
-                        Me.StatusBar1.Text = "Populating config file for " & test_something.ToString
+                        Me.StatusBar1.Text = "Populating config file for " & checkedReport.ToString
                         PopulateTableByBranch1310(mbr_code, library_name, vRoundUp)
                     Case "QBR1600"
-                        Me.StatusBar1.Text = "Populating config file for " & test_something.ToString
+                        Me.StatusBar1.Text = "Populating config file for " & checkedReport.ToString
                         PopulateConfigTable1600(mbr_code, library_name)
-                        Me.StatusBar1.Text = "Populating the table for " & test_something.ToString
-                        PopulateTable(test_something.ToString)
-                        RoundupConfigEntries(test_something.ToString, vRoundUp)
-                        PopulateTableRounded(test_something.ToString, vRoundUp)
-                        RecalculateTotals(test_something.ToString)
-                        ProcessCrossReference(test_something.ToString)
+                        Me.StatusBar1.Text = "Populating the table for " & checkedReport.ToString
+                        PopulateTable(checkedReport.ToString)
+                        RoundupConfigEntries(checkedReport.ToString, vRoundUp)
+                        PopulateTableRounded(checkedReport.ToString, vRoundUp)
+                        RecalculateTotals(checkedReport.ToString)
+                        ProcessCrossReference(checkedReport.ToString)
                         ' This runs after cross-referencing, so this TOTAL overwrites any TOTAL
                         ' value written by RecalculateTotals or ProcessCrossReference.
-                        execute_noaffected("", "UPDATE " & test_something.ToString & " SET TOTAL = CREDITS + OTHER_ASSETS + OFF_BALANCE_SHEET_COMMITMENTS ")
+                        execute_noaffected("", "UPDATE " & checkedReport.ToString & " SET TOTAL = CREDITS + OTHER_ASSETS + OFF_BALANCE_SHEET_COMMITMENTS ")
                     Case "QBR1700"
-                        Me.StatusBar1.Text = "Populating config file for " & test_something.ToString
+                        Me.StatusBar1.Text = "Populating config file for " & checkedReport.ToString
                         PopulateTable1700(mbr_code, library_name, vRoundUp, 50)
                     Case Else
-                        Me.StatusBar1.Text = "Populating config file for " & test_something.ToString
+                        Me.StatusBar1.Text = "Populating config file for " & checkedReport.ToString
                         PopulateConfigTableGlobus(mbr_code, library_name)
-                        Me.StatusBar1.Text = "Populating the table for " & test_something.ToString
-                        PopulateTable(test_something.ToString)
-                        RoundupConfigEntries(test_something.ToString, vRoundUp)
-                        PopulateTableRounded(test_something.ToString, vRoundUp)
+                        Me.StatusBar1.Text = "Populating the table for " & checkedReport.ToString
+                        PopulateTable(checkedReport.ToString)
+                        RoundupConfigEntries(checkedReport.ToString, vRoundUp)
+                        PopulateTableRounded(checkedReport.ToString, vRoundUp)
                         If mbr_code = "MBR1000" Or mbr_code = "QBR1000" Then
                             ' A second rounding pass with 0 digits runs after the vRoundUp pass
                             ' for these two returns.
-                            PopulateTableRounded(test_something.ToString, 0)
+                            PopulateTableRounded(checkedReport.ToString, 0)
                         End If
                         ' For MBR300, totals are not recalculated, so its totals stay as populated
                         ' and rounded.
                         If mbr_code <> "MBR300" Then
-                            RecalculateTotals(test_something.ToString)
+                            RecalculateTotals(checkedReport.ToString)
                         End If
-                        ProcessCrossReference(test_something.ToString)
+                        ProcessCrossReference(checkedReport.ToString)
                         ' Totals are recalculated again after cross-referencing, so they include
                         ' the cross-referenced figures.
                         If mbr_code = "MBR1000" Or mbr_code = "QBR1000" Then
-                            RecalculateTotals(test_something.ToString)
+                            RecalculateTotals(checkedReport.ToString)
                         End If
                 End Select
             End If
             ' Officially load the data from the tables
-            LoadFromDB(test_something.ToString)
+            LoadFromDB(checkedReport.ToString)
         Next
 
         Me.Cursor = Cursors.Default
@@ -279,8 +279,8 @@ Partial Public Class frmGenerateXML
     ''' or loading.
     ''' </summary>
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        For Each test_something As Object In Me.clbName.CheckedItems
-            ProcessCrossReference(test_something.ToString)
+        For Each checkedReport As Object In Me.clbName.CheckedItems
+            ProcessCrossReference(checkedReport.ToString)
         Next
     End Sub
 End Class

@@ -115,8 +115,8 @@ Public Class frmMappings
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If MsgBox("Are you sure you want to delete?", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             Try
-                Dim cmdLWDCTemp As New OleDb.OleDbCommand
-                With cmdLWDCTemp
+                Dim cmdDelete As New OleDb.OleDbCommand
+                With cmdDelete
                     .Connection = New OleDb.OleDbConnection(global_cnn_str)
                     .CommandTimeout = 10000
                     .Connection.Open()
@@ -126,7 +126,7 @@ Public Class frmMappings
                     .Parameters.AddWithValue("?", DataGrid1.Item(DataGrid1.CurrentCell.RowNumber, 24))
                     .ExecuteNonQuery()
                 End With
-                cmdLWDCTemp.Connection.Close()
+                cmdDelete.Connection.Close()
                 ' Reloads the mappings for the current report line so the deleted row drops out of
                 ' the grid.
                 dtgRPT_CurrentCellChanged(sender, e)
