@@ -29,19 +29,17 @@ Public Class setup2
     End Sub
 
     Private Sub setup2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim odbcconn
+        Dim cnn_str As String
         ' The Jet 4.0 provider exists only for 32-bit processes, so the app must run as 32-bit to
         ' open this file.
-        odbcconn = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source= " & DataSubdirectory() & "\Database\efass.mdb"
-        Dim strQuery
-        Dim myConn As Object = New OleDbConnection(odbcconn)
+        cnn_str = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source= " & DataSubdirectory() & "\Database\efass.mdb"
+        Dim myConn As Object = New OleDbConnection(cnn_str)
         Dim myDataAdapter As New OleDbDataAdapter
         Dim myDataTable As New DataTable
         ' Fill leaves an already open connection open, so myConn stays open for the second tab's
         ' Fill below.
         myConn.Open()
 
-        strQuery = "Select * from Efass_rptgroup"
         With myDataAdapter
             .SelectCommand = New OleDbCommand("SELECT * FROM Efass_rptgroup", myConn)
             .UpdateCommand = New OleDbCommand("SELECT * FROM Efass_rptgroup", myConn)
@@ -54,15 +52,11 @@ Public Class setup2
             myDataTable = Nothing
         End With
 
-        Dim odbcconn2
-        odbcconn2 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source= " & DataSubdirectory() & "\Database\efass.mdb"
-        Dim strQuery2
-        Dim myConn2 As Object = New OleDbConnection(odbcconn)
+        Dim myConn2 As Object = New OleDbConnection(cnn_str)
         Dim myDataAdapter2 As New OleDbDataAdapter
         Dim myDataTable2 As New DataTable
         myConn2.Open()
 
-        strQuery2 = "Select * from rpt_type"
         With myDataAdapter2
             ' This Fill reads through myConn, so myConn must not be closed before this point.
             .SelectCommand = New OleDbCommand("SELECT * FROM rpt_type", myConn)

@@ -22,9 +22,9 @@ Partial Module utility
         Dim cmd5 As OleDb.OleDbCommand
         Dim rsCmd5 As OleDb.OleDbDataReader
         Dim strSQL As String
-        Dim x
-        Dim x1
-        Dim x2
+        Dim lossAmt
+        Dim doubtfulAmt
+        Dim substandardAmt
 
         Try
             z = False
@@ -66,23 +66,24 @@ Partial Module utility
             If rsCmd1.HasRows Then
                 z = True
                 Do While rsCmd1.Read
-                    x2 = 0
-                    x1 = 0
-                    x = 0
-                    ' Only one of x2, x1, x is set per row. A classification other than S, D or L
-                    ' leaves all three at zero, and a NULL classification throws on Trim.
+                    substandardAmt = 0
+                    doubtfulAmt = 0
+                    lossAmt = 0
+                    ' Only one of substandardAmt, doubtfulAmt and lossAmt is set per row. A
+                    ' classification other than S, D or L leaves all three at zero, and a NULL
+                    ' classification throws on Trim.
                     Select Case rsCmd1.Item("Classification").Trim
                         Case "S"
                             ' Math.Round rounds halves to even: with divisor 1000, 1,234,567
                             ' becomes 1235 and 2,500 becomes 2.
-                            x2 = Math.Round(rsCmd1.Item("balance") / divisor)
-                            x2 = Math.Round(x2)
+                            substandardAmt = Math.Round(rsCmd1.Item("balance") / divisor)
+                            substandardAmt = Math.Round(substandardAmt)
                         Case "D"
-                            x1 = Math.Round(rsCmd1.Item("balance") / divisor)
-                            x1 = Math.Round(x1)
+                            doubtfulAmt = Math.Round(rsCmd1.Item("balance") / divisor)
+                            doubtfulAmt = Math.Round(doubtfulAmt)
                         Case "L"
-                            x = Math.Round(rsCmd1.Item("balance") / divisor)
-                            x = Math.Round(x)
+                            lossAmt = Math.Round(rsCmd1.Item("balance") / divisor)
+                            lossAmt = Math.Round(lossAmt)
                     End Select
                     cmd = New OleDb.OleDbCommand
                     With cmd
@@ -121,9 +122,9 @@ Partial Module utility
                         ' This scaled provision is overwritten for the whole branch by the UPDATE
                         ' after the loop.
                         .Parameters.Add("@BRANCHS_PROVISION", Math.Round(rsCmd1.Item("provision") / divisor))
-                        .Parameters.Add("@SUBSTANDARD", x2)
-                        .Parameters.Add("@DOUBTFULL", x1)
-                        .Parameters.Add("@LOSS", x)
+                        .Parameters.Add("@SUBSTANDARD", substandardAmt)
+                        .Parameters.Add("@DOUBTFULL", doubtfulAmt)
+                        .Parameters.Add("@LOSS", lossAmt)
                         .Parameters.Add("@BRANCHCODE", branchCode)
                         .Parameters.Add("@BRANCHNAME", branchName)
                         .ExecuteNonQuery()
