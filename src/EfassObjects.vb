@@ -45,13 +45,13 @@ Public Class EfassObjects
 
         ' DSN and user ID are trimmed, but the password is used exactly as typed, so leading or
         ' trailing spaces stay part of it.
-        str_conn = "DSN=" & txtdatasource.Text.Trim.TrimEnd() & ";UID='" & txtuserid.Text.Trim.TrimEnd() & "';PWD='" & txtpassword.Text & "';" ' 20070801
+        str_conn = "DSN=" & txtdatasource.Text.Trim & ";UID='" & txtuserid.Text.Trim & "';PWD='" & txtpassword.Text & "';" ' 20070801
 
         cn_odbc.ConnectionString = str_conn
         ' Timeout is in seconds: 99999 seconds is about 27.8 hours.
         cn_odbc.ConnectionTimeout = 99999
         Try
-            System.Diagnostics.Debug.Write("DSN=" & txtdatasource.Text.Trim.TrimEnd())
+            System.Diagnostics.Debug.Write("DSN=" & txtdatasource.Text.Trim)
             cn_odbc.Open()
             If cn_odbc.State = ConnectionState.Open Then
                 MsgBox("Connection established ....")
@@ -95,12 +95,12 @@ Public Class EfassObjects
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
 
-        If txtname.Text.TrimEnd.TrimStart = "" Then
+        If txtname.Text.Trim = "" Then
             MsgBox("Unable to refresh data- blank table name...")
             Exit Sub
         End If
 
-        Dim sSQL As String = "select * from " & txtname.Text.TrimEnd.TrimStart
+        Dim sSQL As String = "select * from " & txtname.Text.Trim
         Dim daMaster As New System.Data.Odbc.OdbcDataAdapter
 
         Dim cmMaster As New System.Data.Odbc.OdbcCommand(sSQL, cn_odbc)

@@ -383,10 +383,8 @@ Public Class CONVERTDATA
         Dim datadap As New OleDb.OleDbDataAdapter
         Dim datatab As New DataTable
         datacon.Open()
-        Dim cmdstrng
-        cmdstrng = "Select * from " & Trim(cboname.Text)
         Try
-            datadap.SelectCommand = New OleDb.OleDbCommand(cmdstrng, datacon)
+            datadap.SelectCommand = New OleDb.OleDbCommand("Select * from " & Trim(cboname.Text), datacon)
             datadap.TableMappings.Add("Table", "data_table2")
             datadap.Fill(datatab)
             Me.DataGrid1.DataSource = datatab
@@ -945,10 +943,8 @@ Public Class CONVERTDATA
         Dim datadap As New OleDb.OleDbDataAdapter
         Dim datatab As New DataTable
         datacon.Open()
-        Dim cmdstrng
-        cmdstrng = "Select * from " & Trim(cboname.Text)
         Try
-            datadap.SelectCommand = New OleDb.OleDbCommand(cmdstrng, datacon)
+            datadap.SelectCommand = New OleDb.OleDbCommand("Select * from " & Trim(cboname.Text), datacon)
             datadap.TableMappings.Add("Table", "data_table2")
             datadap.Fill(datatab)
             Me.DataGrid1.DataSource = datatab
